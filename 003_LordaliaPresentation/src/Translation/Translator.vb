@@ -116,7 +116,7 @@ Namespace Translation
         ''' <summary>
         ''' gets the culture info of the current language code
         ''' </summary>
-        Public ReadOnly Property CultureInfo() As System.Globalization.CultureInfo
+        Public ReadOnly Property CultureInfo() As System.Globalization.CultureInfo Implements ITranslator.CultureInfo
 
             Get
                 Return CultureInfo(Nothing)
@@ -128,7 +128,7 @@ Namespace Translation
         ''' <summary>
         ''' gets the culture info of a given language code
         ''' </summary>
-        Public ReadOnly Property CultureInfo(ByVal lang As String) As System.Globalization.CultureInfo
+        Public ReadOnly Property CultureInfo(ByVal lang As String) As System.Globalization.CultureInfo Implements ITranslator.CultureInfo
 
             Get
                 ' Nothing means the current Language. Codes not listed, such as "31", give en-GB.
@@ -259,7 +259,7 @@ Namespace Translation
         ''' gets a translated format string and formats it with the given arguments
         ''' </summary>
         <StringFormatMethod("text")> _
-        Public Function Format(ByVal text As String, ByVal ParamArray args() As Object) As String
+        Public Function Format(ByVal text As String, ByVal ParamArray args() As Object) As String Implements ITranslator.Format
             ' Only the looked-up text is formatted, and "%s" placeholders are not filled here. The
             ' translated text must be a valid composite format string for the given arguments, or
             ' String.Format throws.
@@ -341,7 +341,7 @@ Namespace Translation
         ''' <summary>
         ''' gets a hashtable containing all strings and translations
         ''' </summary>
-        Public Function GetStrings() As Hashtable
+        Public Function GetStrings() As Hashtable Implements ITranslator.GetStrings
             Dim hash As New Hashtable()
             If TranslationSource Is Nothing Then Return hash
             hash = TranslationSource.GetStrings(Me.Language)

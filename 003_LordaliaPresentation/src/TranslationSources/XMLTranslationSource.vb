@@ -100,7 +100,7 @@ Public Class XMLTranslationSource
         End Get
     End Property
 
-    Public Function WriteDataTable(table As DataTable, lngFilename As String, config As DataTable) As Boolean
+    Public Function WriteDataTable(table As DataTable, lngFilename As String, config As DataTable) As Boolean Implements ITranslationSource.WriteDataTable
         Dim xmlWriter As New XmlTextWriter(Functions.GetDissolvedPath(lngFilename), Encoding.UTF8)
         Try
             xmlWriter.Formatting = Formatting.Indented

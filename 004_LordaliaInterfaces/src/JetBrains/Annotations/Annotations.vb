@@ -4,6 +4,35 @@ Namespace JetBrains.Annotations
 ''' These attributes carry no logic and only mark code for static analysis tools, which recognize
 ''' them by name; keep their class names unchanged.
 ''' </summary>
+<AttributeUsage(AttributeTargets.Method Or AttributeTargets.Parameter Or AttributeTargets.Property Or AttributeTargets.Delegate Or AttributeTargets.Field)>
+Public NotInheritable Class NotNullAttribute
+    Inherits System.Attribute
+End Class
+
+''' <summary>
+''' Names the parameter that holds the format string, so analyzers can check its placeholders.
+''' </summary>
+<AttributeUsage(AttributeTargets.Constructor Or AttributeTargets.Method)>
+Public NotInheritable Class StringFormatMethodAttribute
+    Inherits System.Attribute
+
+    Private m_FormatParameterName As String
+
+    Public Sub New(<NotNull> formatParameterName__1 As String)
+        FormatParameterName = formatParameterName__1
+    End Sub
+
+    <NotNull>
+    Public Property FormatParameterName As String
+        Get
+            Return m_FormatParameterName
+        End Get
+        Private Set(value As String)
+            m_FormatParameterName = value
+        End Set
+    End Property
+End Class
+
 <AttributeUsage(AttributeTargets.Method Or AttributeTargets.Property)>
 Public NotInheritable Class AspDataFieldsAttribute
     Inherits System.Attribute
