@@ -3,6 +3,8 @@
 # Prints the totals as one line "N passed, N failed" and exits non-zero when a test fails.
 set -euo pipefail
 cd "$(dirname "$0")"
+# Windows Forms tests need an X display: without one, run again under Xvfb.
+if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a "$0" "$@"; fi
 export MONO_IOMAP=all
 dotnet build RENLEZA.slnx -c Release -nologo -v q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
