@@ -158,35 +158,35 @@ Public Class AddAttributes
             Else
                 If ownerName.ToUpper = "BLOCKCONNECTOR" Then
                     bDevice = True
-                    owners.Add(Owner.smp_con)
+                    owners.Add(Owner.BlockConnector)
                 ElseIf ownerName.ToUpper = "BLOCKDEVICE" Then
                     bDevice = True
-                    owners.Add(Owner.smp_dev)
+                    owners.Add(Owner.BlockDevice)
                 ElseIf ownerName.ToUpper = "CABLE" Then
                     bDevice = True
-                    owners.Add(Owner.wire_bundle)
+                    owners.Add(Owner.Cable)
                 ElseIf ownerName.ToUpper = "CABLETYPE" Then
                     bDevice = True
-                    owners.Add(Owner.cab_typ_device)
+                    owners.Add(Owner.CableType)
                 ElseIf ownerName.ToUpper = "COMPONENT" Then
                     bComponent = True
-                    owners.Add(Owner.cmp)
+                    owners.Add(Owner.Component)
                 ElseIf ownerName.ToUpper = "CONNECTOR" Then
                     bDevice = True
-                    owners.Add(Owner.conn)
+                    owners.Add(Owner.Connector)
                 ElseIf ownerName.ToUpper = "CORETYPE" Then
                     bDevice = True
-                    owners.Add(Owner.wire_type_device)
+                    owners.Add(Owner.CoreType)
                 ElseIf ownerName.ToUpper = "DEVICE" Then
                     bDevice = True
-                    owners.Add(Owner.device)
+                    owners.Add(Owner.Device)
                 ElseIf ownerName.ToUpper = "HOSETUBE" Then
                     bDevice = True
-                    owners.Add(Owner.hose_tube_device)
+                    owners.Add(Owner.HoseTube)
                 ElseIf ownerName.ToUpper = "HOSETUBETYPE" Then
                     bDevice = True
                     ' Unknown owner names are ignored without a message.
-                    owners.Add(Owner.hose_tube_typ_device)
+                    owners.Add(Owner.HoseTubeType)
                 End If
             End If
         Next

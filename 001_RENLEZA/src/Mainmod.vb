@@ -17,6 +17,16 @@ Module Mainmod
     Public tm As Translator
 
     ''' <summary>
+    ''' Shared measuring surface for the label texts, created once from the hidden dummyfrm.
+    ''' </summary>
+    Public dg As Graphics
+    Public dummyfrm As New Form
+    ''' <summary>
+    ''' Set when a print preview closes or a print run has produced its last page.
+    ''' </summary>
+    Public printed As Boolean
+
+    ''' <summary>
     ''' Searches the cable, schema and logic user tools for a Command containing executablename with
     ''' Wait set to "True". After the user confirms, Wait is set to "False". Returns True as soon as
     ''' the first entry has been changed.

@@ -93,5 +93,12 @@ Partial Public Class PrintSettings
 
     End Sub
 
+    ''' <summary>
+    ''' Reads a number typed with either decimal mark, so "2,5" and "2.5" both give 2.5.
+    ''' </summary>
+    Private Shared Function CaclDbl(text As String) As Double
+        Return Double.Parse(text.Replace(","c, "."c), Globalization.CultureInfo.InvariantCulture)
+    End Function
+
 #End Region
 End Class

@@ -438,4 +438,28 @@ Partial Public Class PrintSettings
         DoPrintExport()
         AskForPrinter = myAskForPrinter
     End Sub
+
+    ''' <summary>
+    ''' Whether text matches a pattern of the label grid as a whole, where "*" stands for any
+    ''' characters and case is ignored. For example, "X*" matches "x12" but not "-X1".
+    ''' </summary>
+    Private Function MatchesFilter(filter As String, text As String) As Boolean
+        Return Regex.IsMatch(text, "^" & Regex.Escape(filter).Replace("\*", ".*") & "$", RegexOptions.IgnoreCase)
+    End Function
+
+    ''' <summary>
+    ''' Whether text matches one of the excluded patterns (count 0, or "*" for a factor of 0), as
+    ''' regular expressions when those are on.
+    ''' </summary>
+    Private Function IsFilteredDueToExclude(text As String) As Boolean
+        For Each pattern As String In _lstPatsIgnore.Keys
+            If chkRegEx.Checked Then
+                If New Regex(pattern.Replace("*", "/*")).Match(text).Captures.Count > 0 Then Return True
+            ElseIf MatchesFilter(pattern, text) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
 End Class

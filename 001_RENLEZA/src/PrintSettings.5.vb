@@ -531,4 +531,74 @@ Partial Public Class PrintSettings
     Private Function GetProjectCompletePinAttributeValue(e3Job As IJobInterface, e3Pin As IPinInterface, attributeName As String) As String
         Return GetPinAttributeValue(e3Job, e3Pin, attributeName)
     End Function
+
+    Private Shared Function GetPinName(pinId As Integer, e3Pin As IPinInterface) As String
+        e3Pin.SetId(pinId)
+        Return e3Pin.GetName
+    End Function
+
+    ''' <summary>
+    ''' The kind of a device, tested in the order GetSortDeviceDesignations picks the kinds: cable
+    ''' (or wire group), terminal, mounting rail, cable duct, connector, device, block, tube, hose.
+    ''' </summary>
+    Private Shared Function GetComponentType(e3Device As Object) As ComponentTypes
+        If e3Device.IsCable = 1 OrElse e3Device.IsWireGroup = 1 Then Return ComponentTypes.Cable
+        If e3Device.IsTerminal = 1 Then Return ComponentTypes.Terminal
+        If e3Device.isMount = 1 Then Return ComponentTypes.MountingRail
+        If e3Device.isCableDuct = 1 Then Return ComponentTypes.CableDuct
+        If e3Device.isConnector = 1 Then Return ComponentTypes.Connector
+        If e3Device.IsDevice = 1 Then Return ComponentTypes.Device
+        If e3Device.IsBlock = 1 Then Return ComponentTypes.Block
+        If e3Device.IsTube = 1 Then Return ComponentTypes.Tube
+        If e3Device.IsHose = 1 Then Return ComponentTypes.Hose
+        Return ComponentTypes.Unknown
+    End Function
+
+    ''' <summary>
+    ''' The value of the first of the attributes found (ids from GetAttributeIds, 1-based), read
+    ''' through an attribute object of the job; "" when there is none.
+    ''' </summary>
+    Private Shared Function GetAttributeValue(e3Job As IJobInterface, ids As Object, count As Integer) As String
+        If count < 1 Then Return String.Empty
+        Dim e3Attribute As Object = e3Job.CreateAttributeObject()
+        Try
+            e3Attribute.SetId(CType(ids, Array).GetValue(1))
+            Return CStr(e3Attribute.GetValue())
+        Finally
+            ConnectToE3.ReleaseComObject(e3Attribute)
+        End Try
+    End Function
+
+    Private Shared Function GetJobAttributeValue(e3Job As IJobInterface, attributeName As String) As String
+        Dim ids As Object = Nothing
+        Dim count As Integer = e3Job.GetAttributeIds(ids, attributeName)
+        Return GetAttributeValue(e3Job, ids, count)
+    End Function
+
+    Private Shared Function GetDeviceAttributeValue(e3Job As IJobInterface, e3Device As IDeviceInterface, attributeName As String) As String
+        Dim ids As Object = Nothing
+        Dim count As Integer = e3Device.GetAttributeIds(ids, attributeName)
+        Return GetAttributeValue(e3Job, ids, count)
+    End Function
+
+    Private Shared Function GetComponentAttributeValue(e3Job As IJobInterface, e3Component As IComponentInterface, attributeName As String) As String
+        Dim ids As Object = Nothing
+        Dim count As Integer = e3Component.GetAttributeIds(ids, attributeName)
+        Return GetAttributeValue(e3Job, ids, count)
+    End Function
+
+    Private Shared Function GetPinAttributeValue(e3Job As IJobInterface, e3Pin As IPinInterface, attributeName As String) As String
+        Dim ids As Object = Nothing
+        Dim count As Integer = e3Pin.GetAttributeIds(ids, attributeName)
+        Return GetAttributeValue(e3Job, ids, count)
+    End Function
+
+    ''' <summary>
+    ''' The device's own attribute where it has one, else the attribute of its component.
+    ''' </summary>
+    Private Shared Function GetProjectCompleteDeviceAttributeValue(e3Job As IJobInterface, e3Device As IDeviceInterface, e3Component As IComponentInterface, attributeName As String) As String
+        If e3Device.HasAttribute(attributeName) > 0 Then Return GetDeviceAttributeValue(e3Job, e3Device, attributeName)
+        Return GetComponentAttributeValue(e3Job, e3Component, attributeName)
+    End Function
+
 End Class

@@ -161,4 +161,268 @@ Partial Public Class PrintSettings
     ''' </summary>
     Private _defaultFilterAttributeValue As Integer
 
+    ''' <summary>
+    ''' The print measure units, with the values of System.Drawing.GraphicsUnit that rbinch and
+    ''' rbmm carry as Tag.
+    ''' </summary>
+    Public Enum GraphicsUnit As Integer
+        inch = 4
+        mm = 6
+    End Enum
+
+    Private Const SETTINGSSECTION As String = "PrintSettings"
+
+    Public Sub New()
+        InitializeComponent()
+        _configuration = New Configuration.Configuration()
+        _mPrintProMarkerAttributes = New List(Of RENLEZA.Data.BaseAttribute)
+        _lstPatsIgnore = New Hashtable
+        _assignments = New SortedList
+        _t1 = New Timer
+        _intMeasure = GraphicsUnit.mm
+        _klemmenOptions = "klemmenOptions=1"
+    End Sub
+
+    ''' <summary>
+    ''' The configuration file found through InternalTools.ConfigurationFileName, or the one in
+    ''' the program folder when there is none yet.
+    ''' </summary>
+    Private ReadOnly Property ConfigurationFile As String
+        Get
+            Dim configurationFileName As New InternalTools.ConfigurationFileName()
+            If configurationFileName.TryGetFileName() Then Return configurationFileName.FileName
+            Return IO.Path.Combine(Application.StartupPath, $"{IO.Path.GetFileNameWithoutExtension(Application.ExecutablePath)}.ini")
+        End Get
+    End Property
+
+    Private Sub PrintSettings_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Dim controlTranslator As New Lordalia.Presentation.Translation.ControlTranslator(tm)
+        controlTranslator.TranslateControl(Me)
+        For Each family As FontFamily In FontFamily.Families
+            cmbFontName.Items.Add(family.Name)
+        Next
+        ComboBoxExportLanguage.Items.Add(tm.GetString(DefaultValueExportLanguage))
+        ComboBoxExportLanguage.SelectedIndex = 0
+        gc_AddidionalData.DataSource = CreateLabelTable()
+        gc_RegEx.DataSource = CreateLabelTable()
+        LoadConfiguration(ConfigurationFile)
+    End Sub
+
+    ''' <summary>
+    ''' A table for the label grids: a text and how often it is printed (1 for a new row).
+    ''' </summary>
+    Private Shared Function CreateLabelTable() As DataTable
+        Dim table As New DataTable()
+        table.Columns.Add(COLTEXT, GetType(String))
+        table.Columns.Add(COLCOUNT, GetType(Integer)).DefaultValue = 1
+        Return table
+    End Function
+
+    ''' <summary>
+    ''' The controls whose values the configuration keeps under their names.
+    ''' </summary>
+    Private Function SettingControls() As Control()
+        Return {chkCables, chkPrintTerminals, chkMountingRails, chkCableDucts, chkConnectors, chkDevices, chkBlocks, chkTubes, chkHoses,
+                rbTerminalName, rbTerminalNameNumber, rbTerminalNumber, TextBoxLocation, TextBoxAssignment, TextBoxBMK, txtFilterAttribute,
+                rbPrintObjectsWithoutFilterAttributeYes, rbPrintObjectsWithoutFilterAttributeNo, chkOpenedSheetsOnly, chkShortenPrefixes,
+                chkSuppressDuplicateLabels, rbmm, rbinch, txtUpperSpace, txtLowerSpace, txtLeftSpace, txtRightSpace, txtWidth, txtHeight,
+                txt_hori_distance, txt_vert_distance, NumericUpDownLine, NumericUpDownColumn, cmbFontName, txtFontSize, chkBold,
+                rbAlignLeft, rbAlignCenter, rbAlignRight, chkMultiLines, chkFitText, chkAskForPrinter, chkRegEx, NumericUpDownMultiply,
+                ButtonEditPrintFileDefaultExportPath}
+    End Function
+
+    ''' <summary>
+    ''' Reads the configuration file and shows it: the form's own settings, the chosen print texts,
+    ''' the label grids and the sections of _configuration.
+    ''' </summary>
+    Private Sub LoadConfiguration(fileName As String)
+        For Each control In SettingControls()
+            Dim value = IniFile.GetValue(fileName, SETTINGSSECTION, control.Name, Nothing)
+            If value Is Nothing Then Continue For
+            If TypeOf control Is CheckBox Then
+                DirectCast(control, CheckBox).Checked = CBool(value)
+            ElseIf TypeOf control Is RadioButton Then
+                If CBool(value) Then DirectCast(control, RadioButton).Checked = True
+            ElseIf TypeOf control Is NumericUpDown Then
+                DirectCast(control, NumericUpDown).Value = CDec(value)
+            Else
+                control.Text = value
+            End If
+        Next
+
+        lcbPrintTextList.Items.Clear()
+        For Each entry As String In IniFile.GetSection(fileName, "PrintTexts")
+            Dim parts = entry.Split("="c)
+            lcbPrintTextList.Items.Add(GetPropertyFromConfigurationString(parts(0)), parts.Length < 2 OrElse parts(1) <> "0")
+        Next
+        LoadLabelTable(fileName, "AdditionalLabels", CType(gc_AddidionalData.DataSource, DataTable))
+        LoadLabelTable(fileName, "Patterns", CType(gc_RegEx.DataSource, DataTable))
+
+        _configuration.Load(fileName)
+        ShowConfiguration()
+    End Sub
+
+    Private Shared Sub LoadLabelTable(fileName As String, section As String, table As DataTable)
+        table.Rows.Clear()
+        For Each entry As String In IniFile.GetSection(fileName, section)
+            Dim separator = entry.IndexOf("="c)
+            If separator > 0 Then table.Rows.Add(entry.Substring(separator + 1), CInt(entry.Substring(0, separator)))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Makes the print text that ToConfigurationString wrote ("Kind#Name") again.
+    ''' </summary>
+    Private Shared Function GetPropertyFromConfigurationString(text As String) As RENLEZA.Data.BaseProperty
+        Dim parts = text.Split("#"c)
+        Select Case parts(0)
+            Case GetType(RENLEZA.Data.ObjectProperty).Name
+                Return RENLEZA.Data.ObjectProperties.GetProperty(CType([Enum].Parse(GetType(RENLEZA.Data.ObjectProperty.Properties), parts(1)), RENLEZA.Data.ObjectProperty.Properties))
+            Case GetType(RENLEZA.Data.DeviceAttribute).Name
+                Return New RENLEZA.Data.DeviceAttribute(parts(1), tm.GetString("Device"))
+            Case GetType(RENLEZA.Data.ComponentAttribute).Name
+                Return New RENLEZA.Data.ComponentAttribute(parts(1), tm.GetString("Component"))
+            Case Else
+                Return New RENLEZA.Data.ProjectAttribute(parts(1), tm.GetString("Project"))
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Shows the sections of _configuration on the M-Print PRO and PROJECT complete tabs.
+    ''' </summary>
+    Private Sub ShowConfiguration()
+        With _configuration.MPrintPro
+            TextBoxCsvDelimiter.Text = .CsvDelimiter
+            TextBoxDefaultExportPath.Text = .DefaultExportPath
+            TextBoxMPrintStartParameter.Text = .MPrintProImportScript
+            TextBoxLocalMPrintProInstallationPath.Text = .LocalMPrintProInstallationPath
+            TextBoxExportMPrintProInstallationPath.Text = .ExportMPrintProInstallationPath
+            CheckEditDirectPrint.Checked = .DoDirectPrint
+            TextBoxDeviceDefaultMarker.Text = .DeviceDefaultMarker
+            TextBoxBlockDefaultMarker.Text = .BlockDefaultMarker
+            TextBoxConnectorDefaultMarker.Text = .ConnectorDefaultMarker
+            TextBoxMountingRailDefaultMarker.Text = .MountingRailDefaultMarker
+            TextBoxCableDefaultMarker.Text = .CableDefaultMarker
+            TextBoxTubeDefaultMarker.Text = .TubeDefaultMarker
+            TextBoxCableDuctDefaultMarker.Text = .CableDuctDefaultMarker
+            TextBoxHoseDefaultMarker.Text = .HoseDefaultMarker
+            TextBoxTerminalDefaultMarker.Text = .TerminalDefaultMarker
+
+            _mPrintProMarkerAttributes.Clear()
+            _mPrintProMarkerAttributes.AddRange(_configuration.DeviceAttributes.Attributes)
+            _mPrintProMarkerAttributes.AddRange(_configuration.ComponentAttributes.Attributes)
+            If .MarkerTypeAttribute IsNot Nothing AndAlso Not _mPrintProMarkerAttributes.Contains(.MarkerTypeAttribute) Then
+                _mPrintProMarkerAttributes.Add(.MarkerTypeAttribute)
+            End If
+            ComboBoxMPrintMarkerTypeAttributeNames.Items.Clear()
+            ComboBoxMPrintMarkerTypeAttributeNames.Items.AddRange(_mPrintProMarkerAttributes.ToArray())
+            ComboBoxMPrintMarkerTypeAttributeNames.SelectedItem = .MarkerTypeAttribute
+        End With
+
+        With _configuration.ProjectComplete
+            ButtonEditLocalExportPath.Text = .LocalExportPath
+            ButtonEditLocalImportConfigurationPath.Text = .LocalImportConfigurationPath
+            ButtonEditLocalInstallationPath.Text = .LocalInstallationPath
+            GridControlExportConfigurations.DataSource = New BindingList(Of ProjectCompleteExportConfiguration)(.ExportConfigurations)
+            RepositoryItemComboBoxImportConfiguration.Items.Clear()
+            If IO.Directory.Exists(.LocalImportConfigurationPath) Then
+                RepositoryItemComboBoxImportConfiguration.Items.AddRange(IO.Directory.GetFiles(.LocalImportConfigurationPath).Select(Function(file) IO.Path.GetFileName(file)).ToArray())
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Takes the values shown on the M-Print PRO and PROJECT complete tabs into _configuration.
+    ''' </summary>
+    Private Sub TakeConfiguration()
+        With _configuration.MPrintPro
+            .CsvDelimiter = TextBoxCsvDelimiter.Text
+            .DefaultExportPath = TextBoxDefaultExportPath.Text
+            .MPrintProImportScript = TextBoxMPrintStartParameter.Text
+            .LocalMPrintProInstallationPath = TextBoxLocalMPrintProInstallationPath.Text
+            .ExportMPrintProInstallationPath = TextBoxExportMPrintProInstallationPath.Text
+            .DoDirectPrint = CheckEditDirectPrint.Checked
+            .DeviceDefaultMarker = TextBoxDeviceDefaultMarker.Text
+            .BlockDefaultMarker = TextBoxBlockDefaultMarker.Text
+            .ConnectorDefaultMarker = TextBoxConnectorDefaultMarker.Text
+            .MountingRailDefaultMarker = TextBoxMountingRailDefaultMarker.Text
+            .CableDefaultMarker = TextBoxCableDefaultMarker.Text
+            .TubeDefaultMarker = TextBoxTubeDefaultMarker.Text
+            .CableDuctDefaultMarker = TextBoxCableDuctDefaultMarker.Text
+            .HoseDefaultMarker = TextBoxHoseDefaultMarker.Text
+            .TerminalDefaultMarker = TextBoxTerminalDefaultMarker.Text
+            .MarkerTypeAttribute = CType(ComboBoxMPrintMarkerTypeAttributeNames.SelectedItem, RENLEZA.Data.BaseAttribute)
+        End With
+        With _configuration.ProjectComplete
+            .LocalExportPath = ButtonEditLocalExportPath.Text
+            .LocalImportConfigurationPath = ButtonEditLocalImportConfigurationPath.Text
+            .LocalInstallationPath = ButtonEditLocalInstallationPath.Text
+            .ExportConfigurations = CType(GridControlExportConfigurations.DataSource, IEnumerable(Of ProjectCompleteExportConfiguration)).ToList()
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Writes everything the form shows into the configuration file.
+    ''' </summary>
+    Private Sub SaveConfiguration(fileName As String)
+        GridViewAddData.UpdateCurrentRow()
+        GridViewRep.UpdateCurrentRow()
+        GridViewExportConfigurations.UpdateCurrentRow()
+        For Each control In SettingControls()
+            Dim value As String
+            If TypeOf control Is CheckBox Then
+                value = CStr(DirectCast(control, CheckBox).Checked)
+            ElseIf TypeOf control Is RadioButton Then
+                value = CStr(DirectCast(control, RadioButton).Checked)
+            ElseIf TypeOf control Is NumericUpDown Then
+                value = CStr(DirectCast(control, NumericUpDown).Value)
+            Else
+                value = control.Text
+            End If
+            IniFile.WriteValue(fileName, SETTINGSSECTION, control.Name, value)
+        Next
+
+        IniFile.DeleteSection(fileName, "PrintTexts")
+        IniFile.WriteSection(fileName, "PrintTexts", lcbPrintTextList.Items.Cast(Of RENLEZA.Data.BaseProperty).Select(
+                             Function(item) $"{item.ToConfigurationString()}={If(lcbPrintTextList.CheckedItems.Contains(item), 1, 0)}").ToArray())
+        SaveLabelTable(fileName, "AdditionalLabels", CType(gc_AddidionalData.DataSource, DataTable))
+        SaveLabelTable(fileName, "Patterns", CType(gc_RegEx.DataSource, DataTable))
+
+        TakeConfiguration()
+        _configuration.Save(fileName)
+    End Sub
+
+    Private Shared Sub SaveLabelTable(fileName As String, section As String, table As DataTable)
+        IniFile.DeleteSection(fileName, section)
+        IniFile.WriteSection(fileName, section, table.Rows.Cast(Of DataRow) _
+                             .Where(Function(row) row.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(row(COLTEXT))) _
+                             .Select(Function(row) $"{row(COLCOUNT)}={row(COLTEXT)}").ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the settings used for this output in the configuration file, so the next start
+    ''' shows them.
+    ''' </summary>
+    Private Sub SetLastActiveConfig()
+        SaveConfiguration(ConfigurationFile)
+    End Sub
+
+    Private Sub rbUnit_CheckedChanged(sender As Object, e As EventArgs) Handles rbmm.CheckedChanged, rbinch.CheckedChanged
+        If DirectCast(sender, RadioButton).Checked Then _intMeasure = CType(CInt(DirectCast(sender, RadioButton).Tag), GraphicsUnit)
+    End Sub
+
+    Private Sub rbTerminal_CheckedChanged(sender As Object, e As EventArgs) Handles rbTerminalName.CheckedChanged, rbTerminalNameNumber.CheckedChanged, rbTerminalNumber.CheckedChanged
+        If rbTerminalName.Checked Then
+            _klemmenOptions = "klemmenOptions=1"
+        ElseIf rbTerminalNameNumber.Checked Then
+            _klemmenOptions = "klemmenOptions=2"
+        ElseIf rbTerminalNumber.Checked Then
+            _klemmenOptions = "klemmenOptions=3"
+        End If
+    End Sub
+
+    Private Sub chkAskForPrinter_CheckedChanged(sender As Object, e As EventArgs) Handles chkAskForPrinter.CheckedChanged
+        AskForPrinter = chkAskForPrinter.Checked
+    End Sub
+
 End Class

@@ -118,7 +118,7 @@ Public Class PrintViewDoc
 
             ' No padding is added here, so printing starts at row 1, column 1.
             If pstartline > rowcnt Or pstartcolumn > colcnt Then
-                MessageBox.Show(tm.GetString("Die angegebene Start- Zeile/Spalte (%s/%s) ist größer als die verfügbaren Zeilen/Spalten (%s/%s).", pstartline, pstartcolumn, rowcnt, colcnt) & vbNewLine & tm.GetString("Die Ausgabe wird in Zeile/Spalte (1/1) begonnen."), "E3.ETPrint...", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(tm.GetString("Die angegebene Start- Zeile/Spalte (%s/%s) ist größer als die verfügbaren Zeilen/Spalten (%s/%s).", New Object() {pstartline, pstartcolumn, rowcnt, colcnt}) & vbNewLine & tm.GetString("Die Ausgabe wird in Zeile/Spalte (1/1) begonnen."), "E3.ETPrint...", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ElseIf pstartline > 1 Or pstartcolumn > 1 Then
                 ' This equals (startLine - 1) * colcnt + startColumn - 1 empty cells. Example:
                 ' start 2/3 with 4 columns gives 2*4 - 1 - 1 = 6, so the first real label lands in
@@ -149,13 +149,13 @@ Public Class PrintViewDoc
             ' The padding has already been applied by this point. Cancelling resets bGetPhVals so
             ' the next run measures again.
             If eheight > pageheight - (gUpperFeed + gLowerFeed) Then
-                MessageBox.Show(tm.GetString("Die Etikettenhöhe %s ist größer als die Seitenhöhe %s.", eheight, pageheight - (gUpperFeed + gLowerFeed)) & vbNewLine & tm.GetString("Bitte korrigieren Sie die Höhe des Etikettendrucks."), "E3.ETPrint", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(tm.GetString("Die Etikettenhöhe %s ist größer als die Seitenhöhe %s.", New Object() {eheight, pageheight - (gUpperFeed + gLowerFeed)}) & vbNewLine & tm.GetString("Bitte korrigieren Sie die Höhe des Etikettendrucks."), "E3.ETPrint", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 e.Cancel = True
                 bGetPhVals = False
                 Exit Sub
             End If
             If ewidth > pagewidth - (gLeftFeed + gRightFeed) Then
-                MessageBox.Show(tm.GetString("Die Etikettenbreite %s ist größer als die Seitenbreite %s.", ewidth, pagewidth - (gLeftFeed + gRightFeed)) & vbNewLine & tm.GetString("Bitte korrigieren Sie die Breite des Etikettendrucks."), "E3.ETPrint", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(tm.GetString("Die Etikettenbreite %s ist größer als die Seitenbreite %s.", New Object() {ewidth, pagewidth - (gLeftFeed + gRightFeed)}) & vbNewLine & tm.GetString("Bitte korrigieren Sie die Breite des Etikettendrucks."), "E3.ETPrint", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 e.Cancel = True
                 bGetPhVals = False
                 Exit Sub
@@ -508,3 +508,20 @@ Public Class SortDeviceDesignation
         End If
     End Sub
 End Class
+
+Public Module PrintHelper
+    ''' <summary>
+    ''' Gives the unprintable left and top margins and the printable width and height of the page
+    ''' behind hdc, in hundredths of an inch.
+    ''' </summary>
+    Public Sub GetHardMargins(hdc As IntPtr, measure As Integer, ByRef left As Single, ByRef top As Single, ByRef width As Single, ByRef height As Single)
+        Using g As Graphics = Graphics.FromHdc(hdc)
+            g.PageUnit = GraphicsUnit.Inch
+            Dim printable As RectangleF = g.VisibleClipBounds
+            left = printable.Left * 100
+            top = printable.Top * 100
+            width = printable.Width * 100
+            height = printable.Height * 100
+        End Using
+    End Sub
+End Module

@@ -2,7 +2,7 @@ Imports RENLEZA.Data
 
 Namespace Configuration
     Public Class DeviceAttributesSection
-        Public Property Attributes As DeviceAttribute() = New List(Of DeviceAttribute).ToArray 'Prevent Nothing
+        Public Property Attributes As DeviceAttribute() = New List(Of DeviceAttribute)().ToArray 'Prevent Nothing
 
         Public Sub Load(fileName As String)
             ' Each INI entry becomes a DeviceAttribute named by that entry and labelled with the

@@ -25,7 +25,7 @@ Public MustInherit Class BaseAttribute
     ''' <summary>
     ''' Only called after Equals(Object) has excluded Nothing and a different runtime type.
     ''' </summary>
-    Protected Function Equals(other As BaseAttribute) As Boolean
+    Protected Overloads Function Equals(other As BaseAttribute) As Boolean
         Return String.Equals(_name, other._name) AndAlso
                String.Equals(_attributeOwner, other._attributeOwner)
     End Function

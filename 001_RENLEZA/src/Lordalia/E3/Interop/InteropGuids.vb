@@ -79,7 +79,7 @@ Namespace Global.Lordalia.E3.Interop
                                             <Out(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByRef y As Object,
                                             <Out(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByRef z As Object,
                                             <Out(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByRef rot As Object,
-                                            <InAttribute(), Out(), [Optional](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByRef pivot As Object) As Integer
+                                            <InAttribute(), Out(), [Optional](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> Optional ByRef pivot As Object = Nothing) As Integer
         <Runtime.InteropServices.DispId(71)>
         Overloads Function GetCarrierId() As Integer
 
@@ -227,6 +227,50 @@ Namespace Global.Lordalia.E3.Interop
 
         <Runtime.InteropServices.DispId(13)>
         Overloads Function GetPinIds(<InAttribute(), Out(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByRef ids As Object) As Integer
+
+    End Interface
+
+    ''' <summary>
+    ''' The base interfaces of the versioned interfaces above. The members the program calls are
+    ''' all declared on the derived interfaces, so these carry none of their own.
+    ''' </summary>
+    Public Interface IDeviceInterface_930
+    End Interface
+
+    Public Interface IJobInterface_1030
+    End Interface
+
+    Public Interface IOutlineInterface_850
+    End Interface
+
+    Public Interface IPinInterface_1023
+    End Interface
+
+    Public Interface ISymbolInterface_1030
+    End Interface
+
+    ''' <summary>
+    ''' A cast to IComponentInterface succeeds only if the server object answers this exact Guid.
+    ''' </summary>
+    <ComImport(), Guid("7F22BDCC-0879-4BA8-84D2-6D76D7685380")>
+    Public Interface IComponentInterface
+
+        <Runtime.InteropServices.DispId(2)>
+        Function SetId(<InAttribute()> ByVal id As Integer) As Integer
+
+        <Runtime.InteropServices.DispId(3)>
+        Function GetName() As <MarshalAs(UnmanagedType.BStr)> String
+
+        <Runtime.InteropServices.DispId(8)>
+        Function GetAttributeIds(<InAttribute(), Out(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Struct)> ByRef ids As Object,
+                                 <InAttribute(), [Optional](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> ByVal attnam As String) As Integer
+
+        <Runtime.InteropServices.DispId(13)>
+        Function HasAttribute(<InAttribute(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> ByVal name As String) As Integer
+
+        <Runtime.InteropServices.DispId(20)>
+        Function Search(<InAttribute(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> ByVal name As String,
+                        <InAttribute(), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)> ByVal version As String) As Integer
 
     End Interface
 
