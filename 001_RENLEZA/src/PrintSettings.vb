@@ -425,4 +425,48 @@ Partial Public Class PrintSettings
         AskForPrinter = chkAskForPrinter.Checked
     End Sub
 
+    ''' <summary>
+    ''' Lets the user choose the print texts among the object properties and the configured
+    ''' attributes; OK shows the chosen ones, in their order and checked, in lcbPrintTextList.
+    ''' </summary>
+    Private Sub ButtonEditPrintProperties_Click(sender As Object, e As EventArgs) Handles ButtonEditPrintProperties.Click
+        Dim selected = lcbPrintTextList.Items.Cast(Of RENLEZA.Data.BaseProperty).ToList()
+        Dim available = GetAvailableProperties().Where(Function(item) Not selected.Contains(item)).ToList()
+        Dim viewModel As New ViewModels.PropertyConfigurationViewModel(available, selected)
+        Using dialog As New PropertyConfigurationDialog(tm, viewModel)
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
+        End Using
+        lcbPrintTextList.Items.Clear()
+        For Each item In viewModel.SelectedProperties
+            lcbPrintTextList.Items.Add(item, True)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The object properties and the configured project, device and component attributes.
+    ''' </summary>
+    Private Function GetAvailableProperties() As List(Of RENLEZA.Data.BaseProperty)
+        Dim properties As New List(Of RENLEZA.Data.BaseProperty)(RENLEZA.Data.ObjectProperties.Properties)
+        properties.AddRange(_configuration.ProjectAttributes.Attributes)
+        properties.AddRange(_configuration.DeviceAttributes.Attributes)
+        properties.AddRange(_configuration.ComponentAttributes.Attributes)
+        Return properties
+    End Function
+
+    Private Sub MenuItemLoadConfig_Click(sender As Object, e As EventArgs) Handles MenuItemLoadConfig.Click
+        Using dialog As New OpenFileDialog With {.Filter = "INI (*.ini)|*.ini|*.*|*.*"}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then LoadConfiguration(dialog.FileName)
+        End Using
+    End Sub
+
+    Private Sub MenuItemSaveConfig_Click(sender As Object, e As EventArgs) Handles MenuItemSaveConfig.Click
+        Using dialog As New SaveFileDialog With {.Filter = "INI (*.ini)|*.ini|*.*|*.*"}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then SaveConfiguration(dialog.FileName)
+        End Using
+    End Sub
+
+    Private Sub MenuItemExit_Click(sender As Object, e As EventArgs) Handles MenuItemExit.Click
+        Close()
+    End Sub
+
 End Class
