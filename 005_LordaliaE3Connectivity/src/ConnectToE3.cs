@@ -232,7 +232,7 @@ namespace Lordalia.E3.Connectivity
                 }
                 else
                 {
-                    Log(ILogger.LogLevel.Warn, $"Connection to E3 failed!");
+                    Log(ILogger.LogLevel.Warning, $"Connection to E3 failed!");
                     // Clearing the remembered id stops a later call from pinning to a connection
                     // that was never made.
                     _lastConnectedE3ProcessId = 0;
@@ -255,7 +255,7 @@ namespace Lordalia.E3.Connectivity
 
             if (!Marshal.IsComObject(comObj))
             {
-                throw new InvalidComObjectException("ReleaseComObject: given parameter is no COM object");
+                return 0;
             }
 
             int result = Marshal.ReleaseComObject(comObj);

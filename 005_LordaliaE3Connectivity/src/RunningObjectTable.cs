@@ -26,10 +26,20 @@ namespace Lordalia.E3.Connectivity {
 
 		}
 		/// <summary>
+		/// IEnumMoniker.Next handing its one moniker back as an out parameter: Mono copies no
+		/// interface array back, so the IMoniker[] of the framework's IEnumMoniker stays empty.
+		/// </summary>
+		[ComImport, Guid("00000102-0000-0000-C000-000000000046"), InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
+		public interface IEnumOneMoniker {
+			[PreserveSig]
+			int Next(int celt, out IMoniker moniker, IntPtr numFetched);
+		}
+
+		/// <summary>
 		/// The create bind ctx
 		/// </summary>
 		[DllImport("ole32.Dll")]
-		private static extern int CreateBindCtx(int reserved, ref IBindCtx bindCtx);
+		private static extern int CreateBindCtx(int reserved, [In, Out] ref IBindCtx bindCtx); // Mono copies an interface back only with [Out]
 
 		/// <summary>
 		/// Gets the running e3 objects
@@ -57,7 +67,7 @@ namespace Lordalia.E3.Connectivity {
 			IntPtr pUnknown = IntPtr.Zero;
 			// Next returns 0 (S_OK) only when the single requested moniker was fetched. Any other
 			// code ends the loop.
-			while (monikerEnumerator.Next(1, monikers, numFetched) == 0)
+			while (((IEnumOneMoniker)monikerEnumerator).Next(1, out monikers[0], numFetched) == 0)
 			{
 				if (Marshal.ReadInt32(numFetched) == 1)
 				{
@@ -70,13 +80,13 @@ namespace Lordalia.E3.Connectivity {
                     {
 						// Name matching ignores case. A second entry with the same process number
 						// makes Dictionary.Add throw.
-						if(connectType.HasFlag(IConnectToE3.E3ConnectionType.RunningE3) && Operators.CompareString(split[0].ToUpper(), "!E3APPLICATION", false) == 0 && Information.IsNumeric(split[1]))
+						if(connectType.HasFlag(IConnectToE3.E3ConnectionType.E3) && Operators.CompareString(split[0].ToUpper(), "!E3APPLICATION", false) == 0 && Information.IsNumeric(split[1]))
 						{
 							obj = null;
 							rot.GetObject(moniker, out obj);
 							e3Objects.Add(Conversions.ToInteger(split[1]), RuntimeHelpers.GetObjectValue(obj));
 						}
-						else if(connectType.HasFlag(IConnectToE3.E3ConnectionType.RunningDBE) && Operators.CompareString(split[0].ToUpper(), "!E3DBEAPPLICATIONFACTORY", false) == 0 && Information.IsNumeric(split[1]))
+						else if(connectType.HasFlag(IConnectToE3.E3ConnectionType.Dbe) && Operators.CompareString(split[0].ToUpper(), "!E3DBEAPPLICATIONFACTORY", false) == 0 && Information.IsNumeric(split[1]))
 						{
 							obj = null;
 							rot.GetObject(moniker, out obj);
