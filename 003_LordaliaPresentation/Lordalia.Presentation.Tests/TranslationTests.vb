@@ -105,7 +105,7 @@ Public Class TranslationTests
     End Sub
 
     <Fact>
-    Public Sub ControlTranslator_TranslatesControlsAndMainMenu()
+    Public Sub ControlTranslator_TranslatesControlsAndMainMenuButLeavesButtonEdit()
         Dim lng = WriteLng("E3.ETPrint.lng", Dict("49", "File", "Datei", "Exit", "Beenden", "Print", "Drucken"))
         Dim translator As New ControlTranslator(New Translator(New XMLTranslationSource(lng), "49"))
         Using form As New Form With {.Menu = New MainMenu()}
@@ -113,7 +113,9 @@ Public Class TranslationTests
             Dim [exit] = file.MenuItems.Add("Exit")
             Dim group As New GroupBox With {.Text = "Print"}
             Dim button As New Button With {.Text = "Print"}
+            Dim buttonEdit As New DevExpress.XtraEditors.ButtonEdit With {.Text = "Print"}
             group.Controls.Add(button)
+            group.Controls.Add(buttonEdit)
             form.Controls.Add(group)
 
             translator.TranslateControl(form)
@@ -122,6 +124,7 @@ Public Class TranslationTests
             Assert.Equal("Beenden", [exit].Text)
             Assert.Equal("Drucken", group.Text)
             Assert.Equal("Drucken", button.Text)
+            Assert.Equal("Print", buttonEdit.Text)
         End Using
     End Sub
 
