@@ -26,7 +26,7 @@ Public Class IniFile
     End Function
 
     <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileSection", SetLastError:=True)> _
-    Private Shared Function WritePrivateProfileSection(ByVal lpAppName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    Private Shared Function WritePrivateProfileSection(ByVal lpAppName As String, ByVal lpString As Byte(), ByVal lpFileName As String) As Integer
     End Function
 
     <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileString", SetLastError:=True)> _
@@ -217,8 +217,8 @@ Public Class IniFile
             fileName = GetIniFileName(fileName)
             If (Not secArray Is Nothing) Then
                 For Each s As String In secArray
-                    ' Each entry ends with a null, and the null added when the string is
-                    ' marshalled forms the double terminator the API expects. The loop
+                    ' Each entry ends with a null, and the null appended when the entries
+                    ' are handed over forms the double terminator the API expects. The loop
                     ' variable converts each element of secArray to String.
                     sections = sections & s & Convert.ToChar(0)
                 Next
@@ -226,7 +226,8 @@ Public Class IniFile
                 ' cannot be used to empty a section.
                 If sections <> "" AndAlso sections.Length <= 65535 Then
                     ' This replaces every existing key in the section with the given entries.
-                    res = WritePrivateProfileSection(section, sections, fileName)
+                    ' They go as bytes, since Mono cuts a marshalled string at its first null.
+                    res = WritePrivateProfileSection(section, Encoding.Default.GetBytes(sections & Convert.ToChar(0)), fileName)
                 End If
             End If
         Catch exc As Exception
