@@ -6,6 +6,7 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 bin=001_RENLEZA/src/bin/Release/net48
 [ -f "$bin/RENLEZA.exe" ] || dotnet build RENLEZA.slnx -c Release -nologo -v q
+./setup-printer.sh
 project=$(realpath "${1:-stubs/E3/SampleProject.e3s}")
 fifo=$(mktemp -u) && mkfifo "$fifo"
 mono "$bin/E3Standin.exe" "$project" < "$fifo" &

@@ -196,8 +196,6 @@ Partial Public Class PrintSettings
     End Property
 
     Private Sub PrintSettings_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim controlTranslator As New Lordalia.Presentation.Translation.ControlTranslator(tm)
-        controlTranslator.TranslateControl(Me)
         For Each family As FontFamily In FontFamily.Families
             cmbFontName.Items.Add(family.Name)
         Next
@@ -206,6 +204,9 @@ Partial Public Class PrintSettings
         gc_AddidionalData.DataSource = CreateLabelTable()
         gc_RegEx.DataSource = CreateLabelTable()
         LoadConfiguration(ConfigurationFile)
+        ' Translated last, so the grid columns that come with the data sources are included.
+        Dim controlTranslator As New Lordalia.Presentation.Translation.ControlTranslator(tm)
+        controlTranslator.TranslateControl(Me)
     End Sub
 
     ''' <summary>

@@ -32,10 +32,9 @@ namespace DevExpress.XtraEditors.Controls
 
     public class LookUpColumnInfo
     {
-        public LookUpColumnInfo(string fieldName, string caption) { FieldName = fieldName; Caption = caption; }
+        public LookUpColumnInfo(string fieldName, string caption) { Caption = caption; }
         public LookUpColumnInfo(string fieldName, string caption, int width, FormatType formatType, string formatString,
             bool visible, HorzAlignment alignment, ColumnSortOrder sortOrder, DefaultBoolean allowSort) : this(fieldName, caption) { }
-        public string FieldName { get; }
         public string Caption { get; set; }
     }
 }
@@ -52,7 +51,7 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemButtonEdit : RepositoryItem
     {
         internal ButtonEdit Owner;
-        public bool AutoHeight { get; set; } = true;
+        public bool AutoHeight { get; set; }
         public BorderStyles BorderStyle { get; set; }
         public List<EditorButton> Buttons { get; } = new List<EditorButton>();
         public override void EndInit() => Owner?.ShowButtons();
@@ -61,8 +60,8 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemLookUpEdit : RepositoryItemButtonEdit
     {
         public List<LookUpColumnInfo> Columns { get; } = new List<LookUpColumnInfo>();
-        public bool ShowFooter { get; set; } = true;
-        public bool ShowHeader { get; set; } = true;
+        public bool ShowFooter { get; set; }
+        public bool ShowHeader { get; set; }
     }
 
     public class RepositoryItemComboBox : RepositoryItemButtonEdit
@@ -80,7 +79,7 @@ namespace DevExpress.XtraEditors.Repository
 namespace DevExpress.XtraEditors
 {
     /// <summary>The text part of an editor; the control translator leaves it alone by its name.</summary>
-    public class TextBoxMaskBox : TextBox { }
+    internal class TextBoxMaskBox : TextBox { }
 
     /// <summary>A text box with the buttons of Properties.Buttons at its right.</summary>
     public class ButtonEdit : Control

@@ -19,7 +19,7 @@ namespace DevExpress.LookAndFeel
     public class UserLookAndFeel
     {
         public string SkinName { get; set; }
-        public bool UseDefaultLookAndFeel { get; set; } = true;
+        public bool UseDefaultLookAndFeel { get; set; }
     }
 }
 
@@ -186,12 +186,12 @@ namespace DevExpress.XtraGrid.Views.Grid
     {
         public bool EnableAppearanceEvenRow { get; set; }
         public NewItemRowPosition NewItemRowPosition { get; set; }
-        public bool ShowGroupPanel { get; set; } = true;
+        public bool ShowGroupPanel { get; set; }
     }
 
     public class GridOptionsCustomization
     {
-        public bool AllowFilter { get; set; } = true;
+        public bool AllowFilter { get; set; }
     }
 
     public class GridViewAppearances
