@@ -1,5 +1,6 @@
 #!/usr/bin/env bash
 # Builds every part, stand-in and test project, then runs all xunit tests on Mono.
+# Tests run one at a time: Windows Forms and GDI+ on Mono are not made for several threads.
 # Prints the totals as one line "N passed, N failed" and exits non-zero when a test fails.
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -13,7 +14,7 @@ results=$(mktemp -d)
 status=0
 for dll in $tests; do
   name=$(basename "$dll" .dll)
-  mono "$runner" "$dll" -noshadow -xml "$results/$name.xml" || status=1
+  mono "$runner" "$dll" -noshadow -parallel none -xml "$results/$name.xml" || status=1
 done
 python3 - "$results" <<'PY'
 import glob, sys, xml.etree.ElementTree as ET

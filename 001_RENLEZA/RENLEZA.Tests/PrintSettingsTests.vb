@@ -6,7 +6,7 @@ Public Class PrintSettingsTests
 
     <Fact>
     Public Sub Start_ConnectsAndShowsTheConfiguration()
-        Using running As New RunningE3("sample.e3s"), form As New PrintSettings()
+        Using running As New RunningE3(Path.Combine(RunningE3.Folder, "SampleProject.e3s")), form As New PrintSettings()
             form.Show()
 
             Assert.Equal("Data", form.XtraTabPageData.Text)

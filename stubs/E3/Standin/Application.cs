@@ -5,6 +5,7 @@
 namespace E3Standin
 {
     using System;
+    using System.Collections.Generic;
     using System.IO;
     using System.Linq;
     using System.Reflection;
@@ -60,6 +61,43 @@ namespace E3Standin
         }
 
         public int GetInstallationLanguage() => int.Parse(_registration[1]);
+
+        /// <summary>
+        /// Sorts the rows of a 2-D array in place by the criteria, one per row of the criteria array:
+        /// the column (1 is the first), 1 for ascending or else descending, and a third value the
+        /// stand-in does not use. Values compare as text, ordinal; equal rows keep their order.
+        /// </summary>
+        public int SortArrayByIndexEx(ref object array, object criteria)
+        {
+            var rows = (Array)array;
+            var keys = (Array)criteria;
+            int r0 = rows.GetLowerBound(0), c0 = rows.GetLowerBound(1), k0 = keys.GetLowerBound(1);
+            object[][] copy = Enumerable.Range(r0, rows.GetLength(0))
+                .Select(r => Enumerable.Range(c0, rows.GetLength(1)).Select(c => rows.GetValue(r, c)).ToArray()).ToArray();
+            IEnumerable<object[]> sorted = copy;
+            for (int k = keys.GetLowerBound(0); k <= keys.GetUpperBound(0); k++)
+            {
+                int column = Convert.ToInt32(keys.GetValue(k, k0)) - 1;
+                bool ascending = Convert.ToInt32(keys.GetValue(k, k0 + 1)) == 1;
+                Func<object[], string> key = row => Convert.ToString(row[column]);
+                sorted = sorted is IOrderedEnumerable<object[]> then
+                    ? (ascending ? then.ThenBy(key, StringComparer.Ordinal) : then.ThenByDescending(key, StringComparer.Ordinal))
+                    : (ascending ? sorted.OrderBy(key, StringComparer.Ordinal) : sorted.OrderByDescending(key, StringComparer.Ordinal));
+            }
+
+            int i = r0;
+            foreach (object[] row in sorted.ToList())
+            {
+                for (int c = 0; c < row.Length; c++)
+                {
+                    rows.SetValue(row[c], i, c0 + c);
+                }
+
+                i++;
+            }
+
+            return copy.Length;
+        }
 
         /// <summary>
         /// The job object comes from E3Standin.Job.dll beside this assembly: its E3Standin.Job.Job,
