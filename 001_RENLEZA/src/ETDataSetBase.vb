@@ -81,9 +81,9 @@ Public Class ETDataSetBase
         ' MeasureString gives no height for an empty string. Blank lines are measured as "a" so
         ' that they still take one line height.
         If vstr = "" Or vstr = " " Then
-            s = dg.MeasureString("a", vfont)
+            s = MeasureInPageUnit(dg, "a", vfont)
         Else
-            s = dg.MeasureString(vstr, vfont)
+            s = MeasureInPageUnit(dg, vstr, vfont)
         End If
         If vfullTextWidth < s.Width Then vfullTextWidth = s.Width
 
@@ -100,9 +100,9 @@ Public Class ETDataSetBase
         For Each t In vtexts
             Dim s As SizeF
             If t = "" Or t = " " Then
-                s = dg.MeasureString("a", vfont)
+                s = MeasureInPageUnit(dg, "a", vfont)
             Else
-                s = dg.MeasureString(t, vfont)
+                s = MeasureInPageUnit(dg, t, vfont)
             End If
             If vfullTextWidth < s.Width Then vfullTextWidth = s.Width
             vfullTextHeigth += s.Height

@@ -209,7 +209,7 @@ Public Class PrintViewDoc
 
             If gNoDemo < 1 Then
                 g.RotateTransform(-45)
-                g.DrawString("D E M O", New Drawing.Font("Arial", 100, FontStyle.Regular, GraphicsUnit.Point), Brushes.LightGray, -80, 150)
+                DrawStringInPageUnit(g, "D E M O", New Drawing.Font("Arial", 100, FontStyle.Regular, GraphicsUnit.Point), Brushes.LightGray, New RectangleF(-80, 150, pagewidth * 2, pageheight), New StringFormat(StringFormatFlags.NoWrap))
                 ' Undoes the rotation so the labels are drawn upright.
                 g.RotateTransform(45)
             End If
@@ -290,7 +290,7 @@ Public Class PrintViewDoc
                     Dim sf As New StringFormat
                     For Each text As String In eds.Texts
 
-                        stringsize = g.MeasureString(text, eds.Font)
+                        stringsize = MeasureInPageUnit(g, text, eds.Font)
                         ' The StringFormat is reused for every line. Left and right alignment
                         ' position tx themselves, and only center sets Alignment.
                         Select Case eds.HoriAlign
@@ -303,7 +303,7 @@ Public Class PrintViewDoc
                         End Select
 
                         Dim rect As New RectangleF(tx, ay, ewidth, eheight)
-                        g.DrawString(text, eds.Font, Brushes.Black, rect, sf)
+                        DrawStringInPageUnit(g, text, eds.Font, Brushes.Black, rect, sf)
                         ay += lineheigth
                     Next
                     sx = sx + ewidth + ghorzDisFeed
@@ -516,12 +516,51 @@ Public Module PrintHelper
     ''' </summary>
     Public Sub GetHardMargins(hdc As IntPtr, measure As Integer, ByRef left As Single, ByRef top As Single, ByRef width As Single, ByRef height As Single)
         Using g As Graphics = Graphics.FromHdc(hdc)
-            g.PageUnit = GraphicsUnit.Inch
+            g.PageUnit = GraphicsUnit.Pixel
             Dim printable As RectangleF = g.VisibleClipBounds
-            left = printable.Left * 100
-            top = printable.Top * 100
-            width = printable.Width * 100
-            height = printable.Height * 100
+            left = printable.Left * 100 / g.DpiX
+            top = printable.Top * 100 / g.DpiY
+            width = printable.Width * 100 / g.DpiX
+            height = printable.Height * 100 / g.DpiY
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Measures text in the page unit of g. Mono's MeasureString answers in pixels whatever the page
+    ''' unit, so the text is measured in pixels and converted.
+    ''' </summary>
+    Public Function MeasureInPageUnit(g As Graphics, text As String, font As Font) As SizeF
+        Dim scale As SizeF = PixelsPerPageUnit(g)
+        Dim unit As GraphicsUnit = g.PageUnit
+        g.PageUnit = GraphicsUnit.Pixel
+        Dim size As SizeF = g.MeasureString(text, font)
+        g.PageUnit = unit
+        Return New SizeF(size.Width / scale.Width, size.Height / scale.Height)
+    End Function
+
+    ''' <summary>
+    ''' Draws text into a layout rectangle given in the page unit of g. Mono's DrawString draws
+    ''' nothing into a rectangle in millimetres or inches, so the rectangle is converted to pixels
+    ''' and the text drawn in pixels.
+    ''' </summary>
+    Public Sub DrawStringInPageUnit(g As Graphics, text As String, font As Font, brush As Brush, layout As RectangleF, format As StringFormat)
+        Dim scale As SizeF = PixelsPerPageUnit(g)
+        Dim unit As GraphicsUnit = g.PageUnit
+        g.PageUnit = GraphicsUnit.Pixel
+        g.DrawString(text, font, brush, New RectangleF(layout.X * scale.Width, layout.Y * scale.Height, layout.Width * scale.Width, layout.Height * scale.Height), format)
+        g.PageUnit = unit
+    End Sub
+
+    ''' <summary>
+    ''' How many pixels make one millimetre or inch on g; 1 in any other page unit.
+    ''' </summary>
+    Private Function PixelsPerPageUnit(g As Graphics) As SizeF
+        Select Case g.PageUnit
+            Case GraphicsUnit.Millimeter
+                Return New SizeF(g.DpiX / 25.4F, g.DpiY / 25.4F)
+            Case GraphicsUnit.Inch
+                Return New SizeF(g.DpiX, g.DpiY)
+        End Select
+        Return New SizeF(1, 1)
+    End Function
 End Module
