@@ -25,6 +25,7 @@ Public Class PrintPreviewEx
         ' Toolbar buttons are not controls, so their tooltips are translated separately.
         If TypeOf ctlfrm Is ToolBar Then
             Dim tBar As ToolBar = CType(ctlfrm, ToolBar)
+            AddHandler tBar.ButtonClick, AddressOf ToolBar_ButtonClick
             For Each tb As ToolBarButton In tBar.Buttons
                 If tb.ToolTipText IsNot Nothing Then
                     tb.ToolTipText = tm.GetString(tb.ToolTipText)
@@ -42,6 +43,14 @@ Public Class PrintPreviewEx
                 getTranslation(c)
             Next
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The preview toolbar of Mono leaves its print button (Tag 0) without function, so the
+    ''' document is printed here.
+    ''' </summary>
+    Private Sub ToolBar_ButtonClick(sender As Object, e As ToolBarButtonClickEventArgs)
+        If TypeOf e.Button.Tag Is Integer AndAlso CInt(e.Button.Tag) = 0 Then Document.Print()
     End Sub
 
     Private Sub transText(ByRef ctl As Control)

@@ -539,16 +539,15 @@ Public Module PrintHelper
     End Function
 
     ''' <summary>
-    ''' Draws text into a layout rectangle given in the page unit of g. Mono's DrawString draws
-    ''' nothing into a rectangle in millimetres or inches, so the rectangle is converted to pixels
-    ''' and the text drawn in pixels.
+    ''' Draws text into a layout rectangle given in the page unit of g, as a path: Mono draws no text
+    ''' into a rectangle in millimetres or inches, neither in the preview nor on the printer, but it
+    ''' draws paths in any unit.
     ''' </summary>
     Public Sub DrawStringInPageUnit(g As Graphics, text As String, font As Font, brush As Brush, layout As RectangleF, format As StringFormat)
-        Dim scale As SizeF = PixelsPerPageUnit(g)
-        Dim unit As GraphicsUnit = g.PageUnit
-        g.PageUnit = GraphicsUnit.Pixel
-        g.DrawString(text, font, brush, New RectangleF(layout.X * scale.Width, layout.Y * scale.Height, layout.Width * scale.Width, layout.Height * scale.Height), format)
-        g.PageUnit = unit
+        Using path As New GraphicsPath()
+            path.AddString(text, font.FontFamily, CInt(font.Style), font.SizeInPoints / 72 * g.DpiY / PixelsPerPageUnit(g).Height, layout, format)
+            g.FillPath(brush, path)
+        End Using
     End Sub
 
     ''' <summary>
