@@ -47,10 +47,13 @@ Public Class PrintPreviewEx
 
     ''' <summary>
     ''' The preview toolbar of Mono leaves its print button (Tag 0) without function, so the
-    ''' document is printed here.
+    ''' document is printed here, to the printer rather than to the preview it was made for.
     ''' </summary>
     Private Sub ToolBar_ButtonClick(sender As Object, e As ToolBarButtonClickEventArgs)
-        If TypeOf e.Button.Tag Is Integer AndAlso CInt(e.Button.Tag) = 0 Then Document.Print()
+        If TypeOf e.Button.Tag Is Integer AndAlso CInt(e.Button.Tag) = 0 Then
+            Document.PrintController = New Printing.StandardPrintController()
+            Document.Print()
+        End If
     End Sub
 
     Private Sub transText(ByRef ctl As Control)
