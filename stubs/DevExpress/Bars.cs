@@ -14,7 +14,20 @@ namespace DevExpress.XtraBars
         public int Id { get; set; }
         public string Name { get; set; }
         public ImageOptions ImageOptions { get; } = new ImageOptions();
+
+        /// <summary>Raised when the item's entry in a menu is clicked.</summary>
+        public event ItemClickEventHandler ItemClick;
+
+        internal void OnItemClick() => ItemClick?.Invoke(this, new ItemClickEventArgs(this));
     }
+
+    public class ItemClickEventArgs : System.EventArgs
+    {
+        public ItemClickEventArgs(BarItem item) { Item = item; }
+        public BarItem Item { get; }
+    }
+
+    public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
 
     public class BarButtonItem : BarItem { }
 
@@ -54,7 +67,8 @@ namespace DevExpress.XtraBars
         internal void ShowPopup(Control owner, Point location)
         {
             _menu.Items.Clear();
-            foreach (var link in LinksPersistInfo) _menu.Items.Add(link.Item.Caption, link.Item.ImageOptions.Image);
+            foreach (var link in LinksPersistInfo)
+                _menu.Items.Add(link.Item.Caption, link.Item.ImageOptions.Image, (s, e) => link.Item.OnItemClick());
             _menu.Show(owner, location);
         }
     }

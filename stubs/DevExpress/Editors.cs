@@ -25,6 +25,15 @@ namespace DevExpress.XtraEditors.Controls
         public ButtonPredefines Kind { get; }
     }
 
+    /// <summary>The pressed button of a ButtonEdit.</summary>
+    public class ButtonPressedEventArgs : System.EventArgs
+    {
+        public ButtonPressedEventArgs(EditorButton button) { Button = button; }
+        public EditorButton Button { get; }
+    }
+
+    public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
+
     public class ComboBoxItemCollection : ObservableCollection<object>
     {
         public void AddRange(IEnumerable<object> items) { foreach (var item in items) Add(item); }
@@ -96,6 +105,9 @@ namespace DevExpress.XtraEditors
 
         public RepositoryItemButtonEdit Properties { get; }
 
+        /// <summary>Raised when one of the buttons is clicked.</summary>
+        public event ButtonPressedEventHandler ButtonClick;
+
         public override string Text { get => _box.Text; set => _box.Text = value; }
 
         internal void ShowButtons()
@@ -106,6 +118,7 @@ namespace DevExpress.XtraEditors
             {
                 var caption = editorButton.Kind == ButtonPredefines.Combo ? "v" : "...";
                 var button = new Button { Dock = DockStyle.Right, Width = 22 };
+                button.Click += (s, e) => ButtonClick?.Invoke(this, new ButtonPressedEventArgs(editorButton));
                 // drawn here, as Mono clips a button's own text at an editor's height
                 button.Paint += (s, e) => TextRenderer.DrawText(e.Graphics, caption, button.Font, button.ClientRectangle,
                     button.ForeColor, TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter);
