@@ -17,6 +17,9 @@ Public NotInheritable Class RunningE3
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         _process.StandardOutput.ReadLine()
         tm = New Translator(New XMLTranslationSource($"{Folder}\E3.ETPrint.lng"))
+        ' As if the user had been told already that E3's databases cannot be read here (Mono has no
+        ' OLE DB), so no message box waits in a test that does not answer it.
+        GetType(PrintSettings).GetField("_databaseErrorShown", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, True)
         Dim conn As New ConnectToE3() With {.MinBuild = 1100, .CheckArchitectureContext = True, .KeepConnection = True}
         Assert.True(conn.Connect(e3))
         tm.Language = e3.GetInstallationLanguage()

@@ -99,6 +99,8 @@ Module Mainmod
     Sub Main()
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
+        ' When the tools menu entry had to be adjusted, the user has closed E3 as asked: end here.
+        If checkUserToolState(IO.Path.GetFileName(Application.ExecutablePath)) Then Return
         Try
             ' Carries settings over from a previous application version only once, guarded by
             ' isUpgraded.

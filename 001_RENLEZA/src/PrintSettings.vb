@@ -195,7 +195,49 @@ Partial Public Class PrintSettings
         End Get
     End Property
 
+    ''' <summary>
+    ''' The device and component attribute names of the definitions the program adds to the project
+    ''' (Scripts\AddAttributes.ini) and of E3's configuration and component databases; they are
+    ''' offered beside the configured attributes.
+    ''' </summary>
+    Private ReadOnly _deviceAttributeNames As New List(Of String)
+    Private ReadOnly _componentAttributeNames As New List(Of String)
+    ''' <summary>
+    ''' Set once the user has been told that E3's databases could not be read.
+    ''' </summary>
+    Private Shared _databaseErrorShown As Boolean
+
+    Private Sub ReadAttributeNames()
+        Dim addAttributes As New AddAttributes()
+        addAttributes.AddAttributesToProject()
+        If addAttributes.DeviceAttributes IsNot Nothing Then _deviceAttributeNames.AddRange(addAttributes.DeviceAttributes)
+        If addAttributes.ComponentAttributes IsNot Nothing Then _componentAttributeNames.AddRange(addAttributes.ComponentAttributes)
+        Try
+            Dim e3Database As New Database.Database(e3.GetConfigurationDatabase(), e3.GetConfigurationDatabaseTableSchema(), e3.GetComponentDatabase(), e3.GetComponentDatabaseTableSchema())
+            e3Database.ReadData()
+            _deviceAttributeNames.AddRange(e3Database.DeviceAttributes)
+            _componentAttributeNames.AddRange(e3Database.ComponentAttributes)
+        Catch exc As Exception
+            If Not _databaseErrorShown Then
+                _databaseErrorShown = True
+                MsgBox("ReadData: " & vbNewLine & exc.Message & vbNewLine & exc.StackTrace, MsgBoxStyle.Critical)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The configured device and component attributes with those of the project and the databases.
+    ''' </summary>
+    Private Function GetDeviceAndComponentAttributes() As List(Of RENLEZA.Data.BaseAttribute)
+        Dim attributes As New List(Of RENLEZA.Data.BaseAttribute)(_configuration.DeviceAttributes.Attributes)
+        attributes.AddRange(_deviceAttributeNames.Select(Function(name) New RENLEZA.Data.DeviceAttribute(name, tm.GetString("Device"))))
+        attributes.AddRange(_configuration.ComponentAttributes.Attributes)
+        attributes.AddRange(_componentAttributeNames.Select(Function(name) New RENLEZA.Data.ComponentAttribute(name, tm.GetString("Component"))))
+        Return attributes.Distinct().ToList()
+    End Function
+
     Private Sub PrintSettings_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ReadAttributeNames()
         For Each family As FontFamily In FontFamily.Families
             cmbFontName.Items.Add(family.Name)
         Next
@@ -310,8 +352,7 @@ Partial Public Class PrintSettings
             TextBoxTerminalDefaultMarker.Text = .TerminalDefaultMarker
 
             _mPrintProMarkerAttributes.Clear()
-            _mPrintProMarkerAttributes.AddRange(_configuration.DeviceAttributes.Attributes)
-            _mPrintProMarkerAttributes.AddRange(_configuration.ComponentAttributes.Attributes)
+            _mPrintProMarkerAttributes.AddRange(GetDeviceAndComponentAttributes())
             If .MarkerTypeAttribute IsNot Nothing AndAlso Not _mPrintProMarkerAttributes.Contains(.MarkerTypeAttribute) Then
                 _mPrintProMarkerAttributes.Add(.MarkerTypeAttribute)
             End If
@@ -444,13 +485,13 @@ Partial Public Class PrintSettings
     End Sub
 
     ''' <summary>
-    ''' The object properties and the configured project, device and component attributes.
+    ''' The object properties, the configured project attributes and the device and component
+    ''' attributes.
     ''' </summary>
     Private Function GetAvailableProperties() As List(Of RENLEZA.Data.BaseProperty)
         Dim properties As New List(Of RENLEZA.Data.BaseProperty)(RENLEZA.Data.ObjectProperties.Properties)
         properties.AddRange(_configuration.ProjectAttributes.Attributes)
-        properties.AddRange(_configuration.DeviceAttributes.Attributes)
-        properties.AddRange(_configuration.ComponentAttributes.Attributes)
+        properties.AddRange(GetDeviceAndComponentAttributes())
         Return properties
     End Function
 

@@ -511,18 +511,16 @@ End Class
 
 Public Module PrintHelper
     ''' <summary>
-    ''' Gives the unprintable left and top margins and the printable width and height of the page
-    ''' behind hdc, in hundredths of an inch.
+    ''' Gives the unprintable left and top margins and the printable width and height of the page,
+    ''' in hundredths of an inch, from the page settings of the printer (Mono offers no device
+    ''' context to ask behind hdc).
     ''' </summary>
     Public Sub GetHardMargins(hdc As IntPtr, measure As Integer, ByRef left As Single, ByRef top As Single, ByRef width As Single, ByRef height As Single)
-        Using g As Graphics = Graphics.FromHdc(hdc)
-            g.PageUnit = GraphicsUnit.Pixel
-            Dim printable As RectangleF = g.VisibleClipBounds
-            left = printable.Left * 100 / g.DpiX
-            top = printable.Top * 100 / g.DpiY
-            width = printable.Width * 100 / g.DpiX
-            height = printable.Height * 100 / g.DpiY
-        End Using
+        Dim page As PageSettings = New PrinterSettings().DefaultPageSettings
+        left = page.HardMarginX
+        top = page.HardMarginY
+        width = page.PrintableArea.Width
+        height = page.PrintableArea.Height
     End Sub
 
     ''' <summary>

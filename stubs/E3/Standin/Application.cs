@@ -63,6 +63,21 @@ namespace E3Standin
         public int GetInstallationLanguage() => int.Parse(_registration[1]);
 
         /// <summary>
+        /// The OLE DB connection strings of the component and configuration databases: Access files
+        /// beside the project (Mono has no OLE DB, so nothing here opens them); no table schema.
+        /// </summary>
+        public string GetComponentDatabase() => Database("Components.mdb");
+
+        public string GetComponentDatabaseTableSchema() => "";
+
+        public string GetConfigurationDatabase() => Database("Configuration.mdb");
+
+        public string GetConfigurationDatabaseTableSchema() => "";
+
+        private string Database(string file) =>
+            "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + Path.Combine(Path.GetDirectoryName(ProjectFile), file);
+
+        /// <summary>
         /// Sorts the rows of a 2-D array in place by the criteria, one per row of the criteria array:
         /// the column (1 is the first), 1 for ascending or else descending, and a third value the
         /// stand-in does not use. Values compare as text, ordinal; equal rows keep their order.
