@@ -179,8 +179,9 @@ Partial Public Class PrintSettings
         _lstPatsIgnore = New Hashtable
         _assignments = New SortedList
         _t1 = New Timer
-        _intMeasure = GraphicsUnit.mm
-        _klemmenOptions = "klemmenOptions=1"
+        ' Until a configuration says otherwise: millimetres, terminals by their strip name.
+        rbmm.Checked = True
+        rbTerminalName.Checked = True
     End Sub
 
     ''' <summary>
