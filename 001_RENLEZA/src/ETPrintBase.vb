@@ -148,6 +148,9 @@ Public Class ETPrintBase
                          DialogResult.Cancel
                         Return
                 End Select
+                ' Mono's dialog leaves its own print controller on the document, with which the
+                ' preview draws no page.
+                printDoc.PrintController = Nothing
 
             End If
             preview.WindowState = FormWindowState.Maximized

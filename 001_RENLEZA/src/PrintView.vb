@@ -131,7 +131,7 @@ Public Class PrintViewDoc
                     ' Each filler holds one empty line, so the per-line height below never divides
                     ' by a zero count.
                     Dim eds As ETDataSetBase = New ETDataSetBase(Nothing, intMeasure)
-                    eds.SetFont("Arial", 12, intMeasure, False, False)
+                    eds.SetFont(FontFamily.GenericSansSerif.Name, 12, intMeasure, False, False)
                     eds.addTextLine("")
                     w.Enqueue(eds)
                     slist.Add(eds)
@@ -539,12 +539,19 @@ Public Module PrintHelper
     ''' <summary>
     ''' Draws text into a layout rectangle given in the page unit of g, as a path: Mono draws no text
     ''' into a rectangle in millimetres or inches, neither in the preview nor on the printer, but it
-    ''' draws paths in any unit.
+    ''' draws paths in any unit. The path is laid out in pixels, where libgdiplus places the glyphs
+    ''' finely enough, and then scaled to the page unit by the transform: libgdiplus outlines a
+    ''' filled path with a line one device unit wide (a point on the printer) unless the transform
+    ''' scales.
     ''' </summary>
     Public Sub DrawStringInPageUnit(g As Graphics, text As String, font As Font, brush As Brush, layout As RectangleF, format As StringFormat)
-        Using path As New GraphicsPath()
-            path.AddString(text, font.FontFamily, CInt(font.Style), font.SizeInPoints / 72 * g.DpiY / PixelsPerPageUnit(g).Height, layout, format)
+        Dim scale As SizeF = PixelsPerPageUnit(g)
+        Using path As New GraphicsPath(), toPageUnit As New Matrix(1 / scale.Width, 0, 0, 1 / scale.Height, 0, 0), transform As Matrix = g.Transform
+            path.AddString(text, font.FontFamily, CInt(font.Style), font.SizeInPoints / 72 * g.DpiY,
+                           New RectangleF(layout.X * scale.Width, layout.Y * scale.Height, layout.Width * scale.Width, layout.Height * scale.Height), format)
+            g.MultiplyTransform(toPageUnit)
             g.FillPath(brush, path)
+            g.Transform = transform
         End Using
     End Sub
 
