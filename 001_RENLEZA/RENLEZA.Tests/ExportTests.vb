@@ -58,7 +58,7 @@ Public Class ExportTests
         End Try
 
         Assert.Equal({"-A1", "-K1", "-K2", "-W1", "-X1", "-X1", "-X1"}, File.ReadAllLines(Path.Combine(_folder, "SampleProject.txt")))
-        Assert.Equal({"Script: Before_ToFile, the export to a file starts", "Script: After_ToFile, the export to a file is written"},
+        Assert.Equal({"Script: Before_ToFile, the export to a file starts", $"Script: After_ToFile, the export to a file is written: {Path.Combine(_folder, "SampleProject.txt")}"},
                      console.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
 
@@ -147,7 +147,7 @@ Public Class ExportRuleTests
         Dim printBase = Labels(New SortDeviceDesignation())
         printBase.ers(0).SetFont("DejaVu Sans", 10, PrintSettings.GraphicsUnit.mm)
         printBase.ers(0).addTextLine("-K1")
-        printBase.ers(0).addTextLine($"Motor{vbNewLine}contactor")
+        printBase.ers(0).addTextLine($"Motor{Environment.NewLine}contactor")
         Dim file = Path.Combine(_folder, "labels.txt")
         Call New FileExport(New ScriptControl() With {.ScriptFullName = Path.Combine(_folder, "none.vb")}, "ToFile", file).Export(printBase)
         Assert.Equal({"-K1Motor contactor"}, IO.File.ReadAllLines(file))

@@ -1,3 +1,6 @@
+Imports Lordalia.Presentation.Translation
+Imports Lordalia.Presentation.TranslationSources
+
 Public Class PrintSettingsTests
 
     Private Shared Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object
@@ -17,6 +20,17 @@ Public Class PrintSettingsTests
             Assert.Equal("ESG 5/10", form.TextBoxDeviceDefaultMarker.Text)
             Assert.Equal("[Marker - Device]", form.ComboBoxMPrintMarkerTypeAttributeNames.SelectedItem.ToString())
             Assert.Equal(tm.GetString("<selected project languages>"), form.ComboBoxExportLanguage.Items(0))
+            Assert.Equal("Open M-Print PRO", form.BarButtonItemOpenMPrintPro.Caption)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PropertyConfigurationDialog_ShowsItsTextsInE3sLanguage()
+        tm = New Translator(New XMLTranslationSource($"{RunningE3.Folder}\E3.ETPrint.lng"), "49")
+        Using dialog As New PropertyConfigurationDialog(tm, New ViewModels.PropertyConfigurationViewModel(New List(Of Data.BaseProperty), New List(Of Data.BaseProperty)))
+            dialog.Show()
+            Assert.Equal({"Eigenschaften konfigurieren", "Verfügbare Eigenschaften", "Ausgewählte Eigenschaften", "Abbrechen"},
+                         {dialog.Text, dialog.LabelAvailableProperties.Text, dialog.LabelSelectedProperties.Text, dialog.ButtonCancel.Text})
         End Using
     End Sub
 

@@ -250,6 +250,9 @@ Partial Public Class PrintSettings
         ' Translated last, so the grid columns that come with the data sources are included.
         Dim controlTranslator As New Lordalia.Presentation.Translation.ControlTranslator(tm)
         controlTranslator.TranslateControl(Me)
+        ' Bar items are no controls, so the translator does not reach them.
+        BarButtonItemOpenMPrintPro.Caption = tm.GetString(BarButtonItemOpenMPrintPro.Caption)
+        BarButtonItemOpenProjectComplete.Caption = tm.GetString(BarButtonItemOpenProjectComplete.Caption)
     End Sub
 
     ''' <summary>

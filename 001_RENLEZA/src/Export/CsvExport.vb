@@ -32,9 +32,10 @@ Namespace Export
                 For Each s In ed.Texts
                     ets += s
                 Next
-                sw.WriteLine(ets.Replace(vbNewLine, " "))
+                sw.WriteLine(ets.Replace(Environment.NewLine, " "))
             Next
             sw.Close()
+            _trigger.MethodParameters("FileName") = _fileName
             _trigger.Run("Script", "After_" & _triggerFunctionName, _fileName)
         End Sub
 
