@@ -83,12 +83,7 @@ Partial Public Class PrintSettings
 
             DoExport(exportFunctions, False)
         Catch ex As Exception
-            ' The stack trace is shown only while a debugger is attached.
-            If System.Diagnostics.Debugger.IsAttached Then
-                MsgBox(ex.Message & ex.StackTrace, MsgBoxStyle.Critical)
-            Else
-                MsgBox(ex.Message, MsgBoxStyle.Critical)
-            End If
+            ShowExportError(ex)
         End Try
 
     End Sub

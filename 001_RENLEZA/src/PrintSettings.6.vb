@@ -110,7 +110,7 @@ Partial Public Class PrintSettings
     End Sub
 
     Private Shared Sub ShowExportError(ex As Exception)
-        ' As DoPrintExport: the stack trace is shown only while a debugger is attached.
+        ' The stack trace is shown only while a debugger is attached.
         If System.Diagnostics.Debugger.IsAttached Then
             MsgBox(ex.Message & ex.StackTrace, MsgBoxStyle.Critical)
         Else
