@@ -55,6 +55,20 @@ Public Class PrintTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A4 holds 6 x 18 labels of 1 x 0.5 in between 0.4 in margins with 0.1 in distances.
+    ''' </summary>
+    <Theory>
+    <InlineData(108, 1)>
+    <InlineData(109, 2)>
+    Public Sub PrintViewDoc_FillsAnInchPageWithTheLabelsThatFit(count As Integer, expectedPages As Integer)
+        Dim texts = Enumerable.Range(1, count).Select(Function(i) $"-K{i}").ToArray()
+        Using document As New PrintViewDoc(PrintSettings.GraphicsUnit.inch, 1, 1, 0.4, 0.4, 0.1, 0.1, 0.4, 0.4, 1, 0.5, Labels(PrintSettings.GraphicsUnit.inch, texts), 0, 0)
+            document.DefaultPageSettings.PaperSize = New PaperSize("A4", 827, 1169)
+            Assert.Equal(expectedPages, Pages(document).Length)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(PrintSettings.GraphicsUnit.mm, 50, 20, 10)>
     <InlineData(PrintSettings.GraphicsUnit.inch, 2, 1.5, 0)>

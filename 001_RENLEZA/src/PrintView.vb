@@ -404,13 +404,13 @@ Public Class PrintViewDoc
     ''' <summary>
     ''' Returns the largest count i with rand1 + rand2 + i*eSize + (i-1)*eDistance &lt;= pSize.
     ''' Example: pSize 297, eSize 50, distance 5, feeds 10+10 gives 5, because 290 fits and 345 does
-    ''' not. The Single feeds are rounded to Integer on the call.
+    ''' not. The feeds are taken as given, so 0.4 in stays 0.4 in.
     ''' </summary>
-    Private Function CalcMaxColumnRows(ByVal pSize As Single, ByRef eSize As Single, ByVal eDistance As Single, ByVal rand1 As Integer, ByVal rand2 As Integer) As Integer
+    Private Function CalcMaxColumnRows(ByVal pSize As Single, ByRef eSize As Single, ByVal eDistance As Single, ByVal rand1 As Single, ByVal rand2 As Single) As Integer
         Try
 
 
-            For i As Integer = 1 To pSize
+            For i As Integer = 1 To pSize / eSize + 1
                 If eDistance > 0 Then
                     If pSize - (rand1 + rand2 + i * eSize + (i - 1) * eDistance) < 0 Then
                         Exit Function
@@ -429,8 +429,8 @@ Public Class PrintViewDoc
         Catch ex As Exception
 
         End Try
-        ' Reached when the loop never exits early or an exception occurs, giving 0, which the
-        ' caller treats as nothing fits.
+        ' The loop runs past pSize / eSize, so it always exits early; this is reached only on an
+        ' exception (a label size of 0), giving 0, which the caller treats as nothing fits.
         Return 0
     End Function
 
