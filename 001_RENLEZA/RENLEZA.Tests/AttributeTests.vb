@@ -53,8 +53,12 @@ Public Class AttributeTests
             Dim definitions As Object = e3.CreateJobObject().CreateAttributeDefinitionObject()
             Assert.True(definitions.Search("DeviceMark") > 0 AndAlso definitions.Search("PartNo") > 0 AndAlso definitions.Search("Both") > 0)
 
-            Dim stopped = AddAttributesFrom("Early;Early;String;Device;True", "Bad;Bad;String;Device;maybe")
-            Assert.Null(stopped.DeviceAttributes)
+            ' The bad line stops the run, and the user is told.
+            Using answer = AnswerWithOk()
+                Dim stopped = AddAttributesFrom("Early;Early;String;Device;True", "Bad;Bad;String;Device;maybe")
+                Assert.Null(stopped.DeviceAttributes)
+                Assert.False(answer.Enabled)
+            End Using
         End Using
     End Sub
 

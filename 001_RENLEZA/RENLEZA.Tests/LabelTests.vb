@@ -57,6 +57,9 @@ Public Class LabelTests
         _form.chkPrintTerminals.Checked = True
         CType(GetType(PrintSettings).GetProperty(terminalOption, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form), RadioButton).Checked = True
         Assert.Equal(expected.Split(","c), Labels())
+        ' Without a print text the terminals keep the same labels.
+        _form.lcbPrintTextList.SetItemChecked(0, False)
+        Assert.Equal(expected.Split(","c), Labels())
     End Sub
 
     <Fact>
@@ -85,6 +88,7 @@ Public Class LabelTests
         _form.chkOpenedSheetsOnly.Checked = True
         _form.lcbPrintTextList.Items.Add(New DeviceAttribute("Function", "Device"), False)
         CType(_form.gc_AddidionalData.DataSource, DataTable).Rows.Add("Spare#1", 2)
+        CType(_form.gc_AddidionalData.DataSource, DataTable).Rows.Add("Lüfter", 1)
         _form.TextBoxCsvDelimiter.Text = ","
         Invoke(_form, "SaveConfiguration", file)
 
@@ -97,8 +101,8 @@ Public Class LabelTests
             Assert.False(loaded.chkDevices.Checked)
             Assert.Equal({"Device name", "[Function - Device]"}, loaded.lcbPrintTextList.Items.Cast(Of Object).Select(Function(item) item.ToString()))
             Assert.Equal(1, loaded.lcbPrintTextList.CheckedItems.Count)
-            Dim row = CType(loaded.gc_AddidionalData.DataSource, DataTable).Rows(0)
-            Assert.Equal({"Spare#1", "2"}, {CStr(row("Text")), CStr(row("Anzahl"))})
+            Dim rows = CType(loaded.gc_AddidionalData.DataSource, DataTable).Rows
+            Assert.Equal({"Spare#1", "2", "Lüfter", "1"}, {CStr(rows(0)("Text")), CStr(rows(0)("Anzahl")), CStr(rows(1)("Text")), CStr(rows(1)("Anzahl"))})
             Assert.Equal(",", loaded.TextBoxCsvDelimiter.Text)
         End Using
         IO.File.Delete(file)

@@ -41,53 +41,54 @@ Public Class AddAttributes
             ' missing, or when an error stops the run, they keep their earlier values.
             If (File.Exists(strFile)) Then
                 Dim strLine As String = String.Empty
-                Dim objReader As New IO.StreamReader(strFile)
-                Do While objReader.Peek() <> -1
-                    strLine = objReader.ReadLine()
+                Using objReader As New IO.StreamReader(strFile)
+                    Do While objReader.Peek() <> -1
+                        strLine = objReader.ReadLine()
 
-                    'Ignore those rows beginning with "'" 
-                    If strLine.StartsWith("'") Then Continue Do
+                        'Ignore those rows beginning with "'" 
+                        If strLine.StartsWith("'") Then Continue Do
 
-                    ' The line format is name;prompt;type;owners;single[;unique], for example
-                    ' "A;P;String;Device|Component;True;Project". A line with fewer than five
-                    ' fields is skipped.
-                    Dim arrAttrib() As String = strLine.Split(";")
-                    If arrAttrib.Length > 4 Then
+                        ' The line format is name;prompt;type;owners;single[;unique], for example
+                        ' "A;P;String;Device|Component;True;Project". A line with fewer than five
+                        ' fields is skipped.
+                        Dim arrAttrib() As String = strLine.Split(";")
+                        If arrAttrib.Length > 4 Then
 
-                        'Get attribut properties
-                        Dim strName As String = arrAttrib(0)
-                        Dim strPrompt As String = arrAttrib(1)
-                        Dim strValueType As String = arrAttrib(2)
-                        ' A type name that is not recognized leaves the default ValueType.
-                        Dim type As ValueType = GetAttributeType(strValueType)
-                        Dim strOwners() As String = arrAttrib(3).Split("|") 'Multiple values allowed
-                        ' This starts as both. GetAttributeOwners narrows it ByRef only when the
-                        ' owner names are all of one kind.
-                        Dim OwnerType As AddAttributes.OwnerType = OwnerType.both
-                        Dim owners() As Owner = GetAttributeOwners(strOwners, OwnerType)
-                        ' Boolean.Parse accepts only true or false, in any case. Any other text
-                        ' throws, the Catch ends the run, and the remaining lines are not
-                        ' processed.
-                        Dim [single] As Boolean = Boolean.Parse(arrAttrib(4))
+                            'Get attribut properties
+                            Dim strName As String = arrAttrib(0)
+                            Dim strPrompt As String = arrAttrib(1)
+                            Dim strValueType As String = arrAttrib(2)
+                            ' A type name that is not recognized leaves the default ValueType.
+                            Dim type As ValueType = GetAttributeType(strValueType)
+                            Dim strOwners() As String = arrAttrib(3).Split("|") 'Multiple values allowed
+                            ' This starts as both. GetAttributeOwners narrows it ByRef only when the
+                            ' owner names are all of one kind.
+                            Dim OwnerType As AddAttributes.OwnerType = OwnerType.both
+                            Dim owners() As Owner = GetAttributeOwners(strOwners, OwnerType)
+                            ' Boolean.Parse accepts only true or false, in any case. Any other text
+                            ' throws, the Catch ends the run, and the remaining lines are not
+                            ' processed.
+                            Dim [single] As Boolean = Boolean.Parse(arrAttrib(4))
 
-                        'Add attributes to devices or components or both
-                        Dim uniqueValue As Integer = 0
-                        ' The sixth field is optional. When it is missing or not recognized, the
-                        ' value is 0 (NOENTRY).
-                        If arrAttrib.Length > 5 Then uniqueValue = GetUniqueValueUniqueValue(arrAttrib(5))
-                        AddAttributeDefinition(oAttDef, strName, owners, type, [single], uniqueValue)
+                            'Add attributes to devices or components or both
+                            Dim uniqueValue As Integer = 0
+                            ' The sixth field is optional. When it is missing or not recognized, the
+                            ' value is 0 (NOENTRY).
+                            If arrAttrib.Length > 5 Then uniqueValue = GetUniqueValueUniqueValue(arrAttrib(5))
+                            AddAttributeDefinition(oAttDef, strName, owners, type, [single], uniqueValue)
 
-                        'Update lists
-                        If OwnerType = OwnerType.device Or OwnerType = OwnerType.both Then
-                            ' When no owner name is recognized, or only ALL is given, the type
-                            ' stays both and the name goes into both lists.
-                            DeviceAttributeList.Add(strName)
+                            'Update lists
+                            If OwnerType = OwnerType.device Or OwnerType = OwnerType.both Then
+                                ' When no owner name is recognized, or only ALL is given, the type
+                                ' stays both and the name goes into both lists.
+                                DeviceAttributeList.Add(strName)
+                            End If
+                            If OwnerType = OwnerType.component Or OwnerType = OwnerType.both Then
+                                ComponentAttributeList.Add(strName)
+                            End If
                         End If
-                        If OwnerType = OwnerType.component Or OwnerType = OwnerType.both Then
-                            ComponentAttributeList.Add(strName)
-                        End If
-                    End If
-                Loop
+                    Loop
+                End Using
 
                 'Update properties
                 DeviceAttributes = DeviceAttributeList.Distinct.ToArray
@@ -99,7 +100,8 @@ Public Class AddAttributes
                 Exit Sub
             End If
         Catch exp As Exception
-
+            ' The remaining lines are not processed, and the user is told why.
+            MsgBox("AddAttributesToProject: " & vbNewLine & exp.Message & vbNewLine & exp.StackTrace, MsgBoxStyle.Critical)
         Finally
 
             'Release all objects

@@ -36,7 +36,7 @@ Public Class ComLineArgs
 
 		Dim myArg As String
 		For Each myArg In m_ArgHT.Keys
-			m_ArgHTUpper.Add(myArg.ToUpper(System.Globalization.CultureInfo.InvariantCulture), m_ArgHT(myArg))
+			m_ArgHTUpper(myArg.ToUpper(System.Globalization.CultureInfo.InvariantCulture)) = m_ArgHT(myArg)
 		Next
 
 	End Sub
@@ -63,7 +63,7 @@ Public Class ComLineArgs
 		Get
 			Dim arg As String
 			For Each arg In m_ArgHT.Keys
-				If arg.StartsWith("-") Then Return True
+				If arg.StartsWith("-") AndAlso arg <> "-FileName" Then Return True
 			Next
 			Return False
 

@@ -68,8 +68,8 @@ Public Class ETDataSetBase
         End If
 
         ' GDI+ substitutes another family when the requested one is not installed, so a differing
-        ' name means the font was not found.
-        If vfont.Name <> fontname Then
+        ' name, in any letter case, means the font was not found.
+        If String.Compare(vfont.Name, fontname, True) <> 0 Then
             Throw New Exception("Font (" & fontname & ") is not a valid font!")
         End If
     End Sub

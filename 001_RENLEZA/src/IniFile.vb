@@ -112,12 +112,9 @@ Public Class IniFile
                 ' Names that do not fit in the 65535-byte buffer are truncated by the API.
                 Dim len As Integer = GetPrivateProfileSectionNames(res, 65535, fileName)
                 If len > 0 Then
-                    Dim i As Integer
-                    For i = 0 To len - 1
-                        ' The imports use the default ANSI marshalling, so each byte read here
-                        ' is one character of the returned text.
-                        sb.Append(Convert.ToChar(Runtime.InteropServices.Marshal.ReadByte(res, i)))
-                    Next
+                    ' The imports use the default ANSI marshalling, so the bytes read here are
+                    ' text in the system's ANSI code page.
+                    sb.Append(Runtime.InteropServices.Marshal.PtrToStringAnsi(res, len))
                     ' The returned length counts the last name's terminator but not the list's
                     ' final one, so the last character is always that stray null. For sections
                     ' A and B the buffer holds "A\0B\0\0" and len is 4. After removal, "A\0B"
@@ -153,10 +150,7 @@ Public Class IniFile
                 ' Section contents longer than the 32767-byte buffer are truncated by the API.
                 Dim len As Integer = GetPrivateProfileSection(section, res, 32767, fileName)
                 If len > 0 Then
-                    Dim i As Integer
-                    For i = 0 To len - 1
-                        sb.Append(Convert.ToChar(Runtime.InteropServices.Marshal.ReadByte(res, i)))
-                    Next
+                    sb.Append(Runtime.InteropServices.Marshal.PtrToStringAnsi(res, len))
                     ' The layout matches the section names. For "k=v\0x=y\0\0" len is 8, and
                     ' dropping the trailing null leaves two "key=value" entries.
                     sb.Remove(sb.Length - 1, 1)

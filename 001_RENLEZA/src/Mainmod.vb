@@ -103,10 +103,11 @@ Module Mainmod
         If checkUserToolState(IO.Path.GetFileName(Application.ExecutablePath)) Then Return
         Try
             ' Carries settings over from a previous application version only once, guarded by
-            ' isUpgraded.
+            ' isUpgraded, which is saved at once so that the Reload below keeps it.
             If Not My.Settings.isUpgraded Then
                 My.Settings.Upgrade()
                 My.Settings.isUpgraded = True
+                My.Settings.Save()
             End If
             My.Settings.Reload()
 

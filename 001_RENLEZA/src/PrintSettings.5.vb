@@ -121,7 +121,7 @@ Partial Public Class PrintSettings
                                     ElseIf isTerminal = 1 Then
                                         attText = e3Device.GetName
                                         sort.DevTerm = GetPinName(pinId, e3Pin)
-                                    ElseIf isTerminal = 2 Then
+                                    Else
                                         attText = e3Device.GetName
                                         sort.DevTerm = GetPinName(pinId, e3Pin)
                                     End If
@@ -416,7 +416,7 @@ Partial Public Class PrintSettings
                         sort.SetAttribute("DevTerm", sort.DevTerm)
                     Next
                 Else
-                    If e3Device.IsTerminal = 1 And orderedPrintTexts.Count > 0 Then
+                    If e3Device.IsTerminal = 1 Then
                         Select Case isTerminal
                             Case 0
                                 sort.SetAttribute("DevTerm", e3Device.GetName)

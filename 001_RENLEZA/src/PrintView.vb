@@ -225,7 +225,7 @@ Public Class PrintViewDoc
                 ' Light strips mark the unprintable margins. The right and bottom strips reuse the
                 ' left and top margin sizes.
                 g.DrawRectangle(whitePen, 0, 0, phLeft, pageheight)
-                g.DrawRectangle(whitePen, pagewidth - phLeft, 0, pagewidth - phLeft, pageheight)
+                g.DrawRectangle(whitePen, pagewidth - phLeft, 0, phLeft, pageheight)
                 g.DrawRectangle(whitePen, 0, 0, pagewidth, phTop)
                 g.DrawRectangle(whitePen, 0, pageheight - phTop, pagewidth, phTop)
             End If
@@ -284,7 +284,10 @@ Public Class PrintViewDoc
                     End If
 
                     ' Clips to the cell so oversized text cannot spill into neighbouring labels.
-                    g.Clip = New Region(New System.Drawing.RectangleF(sx, sy, ewidth, eheight))
+                    ' The graphics keeps a copy of the region.
+                    Using cell As New Region(New System.Drawing.RectangleF(sx, sy, ewidth, eheight))
+                        g.Clip = cell
+                    End Using
 
                     Dim stringsize, valsize As SizeF
                     Dim sf As New StringFormat
@@ -306,6 +309,7 @@ Public Class PrintViewDoc
                         DrawStringInPageUnit(g, text, eds.Font, Brushes.Black, rect, sf)
                         ay += lineheigth
                     Next
+                    sf.Dispose()
                     sx = sx + ewidth + ghorzDisFeed
 
                     dindex += 1
@@ -327,6 +331,10 @@ Public Class PrintViewDoc
         If btransform = False And e.HasMorePages = False Then
             printed = True
         End If
+        bpenred.Dispose()
+        whitePen.Dispose()
+        bpenblack.Dispose()
+        bpenred2.Dispose()
 
     End Sub
 

@@ -23,18 +23,18 @@ Namespace Export
         ''' </summary>
         Public Sub Export(etPrintBase As ETPrintBase)
             _trigger.Run("Script", "Before_" & _triggerFunctionName, Nothing)
-            Dim sw = New StreamWriter(_fileName)
-            For Each ed As ETDataSetBase In etPrintBase.ers
-                ' Writes one line per dataset, with its texts joined with no separator. Line
-                ' breaks inside the texts become spaces, so each dataset stays on a single output
-                ' line.
-                Dim ets As String = ""
-                For Each s In ed.Texts
-                    ets += s
+            Using sw = New StreamWriter(_fileName)
+                For Each ed As ETDataSetBase In etPrintBase.ers
+                    ' Writes one line per dataset, with its texts joined with no separator. Line
+                    ' breaks inside the texts become spaces, so each dataset stays on a single output
+                    ' line.
+                    Dim ets As String = ""
+                    For Each s In ed.Texts
+                        ets += s
+                    Next
+                    sw.WriteLine(ets.Replace(Environment.NewLine, " "))
                 Next
-                sw.WriteLine(ets.Replace(Environment.NewLine, " "))
-            Next
-            sw.Close()
+            End Using
             _trigger.MethodParameters("FileName") = _fileName
             _trigger.Run("Script", "After_" & _triggerFunctionName, _fileName)
         End Sub
@@ -206,7 +206,7 @@ Namespace Export
             End If
 
             Dim proc As New Process()
-            proc.StartInfo.FileName = _mPrintProExecutable
+            proc.StartInfo.FileName = Environment.ExpandEnvironmentVariables(_mPrintProExecutable)
 
             ' The -p switch is passed only for direct printing. Otherwise the tool just opens the
             ' CSV with the given import filter.

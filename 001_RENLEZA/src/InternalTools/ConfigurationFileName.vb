@@ -130,6 +130,7 @@ Namespace InternalTools
 				regkey = key.OpenSubKey(regRoot & assemblyName & "\")
 				If regkey IsNot Nothing Then
 					configFile = CStr(regkey.GetValue("ConfigFile", Nothing))
+					regkey.Close()
 					If Not (configFile Is Nothing) AndAlso configFile <> "" Then
 						Return configFile
 					End If
@@ -233,6 +234,7 @@ Namespace InternalTools
 				File.Copy(FileName, configFileName)
 
 				_fileName = configFileName
+				_isProgrammFolder = False
 			End If
 
 			Return True

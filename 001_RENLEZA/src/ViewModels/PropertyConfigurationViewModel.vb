@@ -77,7 +77,7 @@ Namespace ViewModels
                 End If
 
                 For i = 0 To AvailableProperties.Count - 1
-                    If AvailableProperties(i).ToString() > [property].ToString() Then
+                    If String.Compare(AvailableProperties(i).ToString(), [property].ToString()) > 0 Then
                         AvailableProperties.Insert(i, [property])
                         Return
                     End If

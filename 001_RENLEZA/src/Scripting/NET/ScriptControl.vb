@@ -193,8 +193,9 @@ Namespace Scripting.NET
 
             compParams.TreatWarningsAsErrors = False
 
-            ' Set compiler options
-            compParams.CompilerOptions = "/imports:System,System.Collections,System.Collections.Generic,System.Data,System.Diagnostics"
+            ' Set compiler options. /imports is an option of the VB compiler only; C# sources name
+            ' their namespaces with using.
+            If provider.GetType Is GetType(Microsoft.VisualBasic.VBCodeProvider) Then compParams.CompilerOptions = "/imports:System,System.Collections,System.Collections.Generic,System.Data,System.Diagnostics"
 
             ' Set import namespaces for VB.NET projects
             If provider.GetType Is GetType(Microsoft.VisualBasic.VBCodeProvider) Then
