@@ -36,6 +36,11 @@ Public Class TranslationTests
 
         Assert.Equal("Seite 2 von 5" & vbCrLf & "Ende" & vbTab & "x", tm.GetString("Page %s of %s", New Object() {2, 5}))
         Assert.Equal("Seite 3 von " & vbCrLf & "Ende" & vbTab & "x", tm.GetString("Page %s of %s", "3"))
+
+        ' Russian text keeps its letters, whatever the code page of the culture it sets.
+        Dim ru = WriteLng("ru.lng", Dict("7", "Save", "Сохранить изменения"))
+        Dim russian As New Translator(New XMLTranslationSource(ru)) With {.Language = "7"}
+        Assert.Equal("Сохранить изменения", russian.GetString("Save"))
     End Sub
 
     <Fact>

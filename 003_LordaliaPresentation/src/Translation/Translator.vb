@@ -504,6 +504,7 @@ Namespace Translation
                 Case "55", "351" : Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("pt-PT")
                 Case "81" : Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("ja-JP")
                 Case "86" : Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("zh-CN")
+                Case "90" : Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("tr-TR")
                 Case Else : Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en")
             End Select
             'Translator.Format is certainly a better solution,
@@ -522,12 +523,12 @@ Namespace Translation
             ' "a\nb" yields two lines.
             text = text.Replace("\" & vbCrLf, "\n")
             text = text.Replace("\" & vbTab, "\t")
-            ' Order matters here. "\\0" is parked on Chr(255) so that the next step, which deletes
-            ' every "\0" marker, leaves it alone. It then comes back as a literal "\0". Any
-            ' Chr(255) already in the text also ends up as "\0".
-            text = text.Replace("\\0", Chr(255))
+            ' Order matters here. "\\0" is parked on ChrW(&HFFFF), a code that is no character in
+            ' any text, so that the next step, which deletes every "\0" marker, leaves it alone. It
+            ' then comes back as a literal "\0".
+            text = text.Replace("\\0", ChrW(&HFFFF))
             text = text.Replace("\0", "")
-            text = text.Replace(Chr(255), "\0")
+            text = text.Replace(ChrW(&HFFFF), "\0")
             Return text
         End Function
 
