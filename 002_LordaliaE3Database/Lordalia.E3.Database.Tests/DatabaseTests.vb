@@ -7,6 +7,8 @@ Public Class DatabaseTests
     Public Sub BuildSQL_QuotesColumnsAndTablesAndPutsSchemaBeforeTables()
         Dim sql = New SQLBuilder("dbo", "[", "]").BuildSQL("SELECT AttributeName, Owner, Owner2 FROM AttributeDefinition")
         Assert.Equal("SELECT [AttributeName], [Owner], [Owner2] FROM [dbo].[AttributeDefinition]", sql)
+        ' A table already in brackets is quoted once.
+        Assert.Equal("SELECT [Name] FROM [dbo].[Symbols]", New SQLBuilder("dbo", "[", "]").BuildSQL("SELECT Name FROM [Symbols]"))
     End Sub
 
     <Fact>

@@ -69,7 +69,11 @@ Public Class SQLBuilder
     Private Sub ReplaceTableName(sender As Object, pToken As TSourceToken, psqlstatement As TCustomSqlStatement)
         Select Case pToken.DBObjType
             Case TDBObjType.dbo_table
-                ' With quotes "[" and "]", the token Symbols becomes [Symbols].
+                ' With quotes "[" and "]", the token Symbols becomes [Symbols]. Existing square
+                ' brackets are removed first, as for the fields.
+                If pToken.SourceCode.StartsWith("[") AndAlso pToken.SourceCode.EndsWith("]") Then
+                    pToken.SourceCode = pToken.SourceCode.TrimStart("["c).TrimEnd("]"c)
+                End If
                 pToken.SourceCode = _quotePrefix & pToken.SourceCode & _quoteSuffix
                 ' With schema dbo, [Symbols] then becomes [dbo].[Symbols]; an empty schema leaves
                 ' no prefix.
