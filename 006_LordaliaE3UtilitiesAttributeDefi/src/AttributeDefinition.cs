@@ -316,8 +316,8 @@ namespace Lordalia.E3.Utilities.AttributeDefinition
                     case FormatString:
                         output.Format = value;
                         // "1" maps to Value and "2" to ValueName. Text that is not a FormatTypes
-                        // name or number becomes Custom, and "0" also yields Custom.
-                        output.FormatType = Enum.TryParse(value, out FormatTypes formatType) ? formatType : FormatTypes.Custom;
+                        // name or defined number becomes Custom, and "0" also yields Custom.
+                        output.FormatType = Enum.TryParse(value, out FormatTypes formatType) && Enum.IsDefined(typeof(FormatTypes), formatType) ? formatType : FormatTypes.Custom;
                         break;
                     case ColourString:
                         output.Colour = int.Parse(value);
