@@ -118,9 +118,6 @@ Partial Public Class PrintSettings
                                     If isTerminal = 0 Then
                                         attText = e3Device.GetName
                                         sort.DevTerm = ""
-                                    ElseIf isTerminal = 1 Then
-                                        attText = e3Device.GetName
-                                        sort.DevTerm = GetPinName(pinId, e3Pin)
                                     Else
                                         attText = e3Device.GetName
                                         sort.DevTerm = GetPinName(pinId, e3Pin)

@@ -193,14 +193,10 @@ Namespace Scripting.NET
 
             compParams.TreatWarningsAsErrors = False
 
-            ' Set compiler options. /imports is an option of the VB compiler only; C# sources name
-            ' their namespaces with using.
-            If provider.GetType Is GetType(Microsoft.VisualBasic.VBCodeProvider) Then compParams.CompilerOptions = "/imports:System,System.Collections,System.Collections.Generic,System.Data,System.Diagnostics"
-
-            ' Set import namespaces for VB.NET projects
+            ' Set import namespaces for VB.NET projects. /imports is an option of the VB compiler
+            ' only; C# sources name their namespaces with using.
             If provider.GetType Is GetType(Microsoft.VisualBasic.VBCodeProvider) Then
-                ' Appends to the /imports list set above, so it must come after CompilerOptions is
-                ' assigned.
+                compParams.CompilerOptions = "/imports:System,System.Collections,System.Collections.Generic,System.Data,System.Diagnostics"
                 compParams.CompilerOptions &= ",Microsoft.VisualBasic"
             End If
 
