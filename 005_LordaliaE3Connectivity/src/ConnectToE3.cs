@@ -274,10 +274,12 @@ namespace Lordalia.E3.Connectivity
         {
             object e3Object = null;
 
-            Dialogs.DispatchViewer.DispatcherViewerForm form = new Dialogs.DispatchViewer.DispatcherViewerForm(e3Objects.Values, dbeObjects.Values, _translator);
-            if (form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+            using (Dialogs.DispatchViewer.DispatcherViewerForm form = new Dialogs.DispatchViewer.DispatcherViewerForm(e3Objects.Values, dbeObjects.Values, _translator))
             {
-                e3Object = form.SelectedE3Object;
+                if (form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+                {
+                    e3Object = form.SelectedE3Object;
+                }
             }
 
             return e3Object;
@@ -352,8 +354,11 @@ namespace Lordalia.E3.Connectivity
             // Counts every E3.series.exe process for any user or session, matching by the WMI
             // Caption value.
             var wmiQuery = new SelectQuery("Select * from Win32_Process Where Caption='E3.series.exe'");
-            var searchProcedure = new ManagementObjectSearcher(wmiQuery);
-            return searchProcedure.Get().Count;
+            using (var searchProcedure = new ManagementObjectSearcher(wmiQuery))
+            using (var processes = searchProcedure.Get())
+            {
+                return processes.Count;
+            }
         }
 
         private int GetParentProcessId(int childProcessId)
@@ -362,10 +367,13 @@ namespace Lordalia.E3.Connectivity
 
             // Returns 0 when no process matches. If several match, the last one read wins.
             var wmiQuery = new SelectQuery("Select * from Win32_Process Where ProcessID='" + childProcessId + "'");
-            var searchProcedure = new ManagementObjectSearcher(wmiQuery);
-            foreach (ManagementObject item in searchProcedure.Get())
+            using (var searchProcedure = new ManagementObjectSearcher(wmiQuery))
+            using (var processes = searchProcedure.Get())
             {
-                parentPid = Convert.ToInt32(item["ParentProcessId"]);
+                foreach (ManagementObject item in processes)
+                {
+                    parentPid = Convert.ToInt32(item["ParentProcessId"]);
+                }
             }
 
             return parentPid;

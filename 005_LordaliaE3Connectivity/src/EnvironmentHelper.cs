@@ -76,8 +76,11 @@ namespace Lordalia.E3.Connectivity
 					bool win32BoolResult = false;
 					// A failed call counts as not 64-bit. On a 64-bit system, a process that does
 					// not run under WOW64 is native 64-bit.
-					if (!IsWow64Process(Process.GetProcessById(procId).Handle, out win32BoolResult))
-						return false;
+					using (Process process = Process.GetProcessById(procId))
+					{
+						if (!IsWow64Process(process.Handle, out win32BoolResult))
+							return false;
+					}
 					return !win32BoolResult;
 				}
 			}

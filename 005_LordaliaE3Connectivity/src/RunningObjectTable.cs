@@ -55,8 +55,8 @@ namespace Lordalia.E3.Connectivity {
 			IMoniker[] monikers = new IMoniker[1];
 			string name = "";
 
-			// Four bytes receive the count that IEnumMoniker.Next writes. This buffer is never
-			// freed here.
+			// Four bytes receive the count that IEnumMoniker.Next writes. The buffer is freed
+			// once the table has been read.
 			IntPtr numFetched = Marshal.AllocHGlobal(4);
 			object obj;
 
@@ -96,16 +96,20 @@ namespace Lordalia.E3.Connectivity {
 							if (factory is IClassFactory)
 							{
 								Guid iid = new Guid("00000000-0000-0000-C000-000000000046"); // IID_IUnknown
-								// A new instance is created and asked for IUnknown. The returned
-								// HRESULT is ignored, and the pointer is wrapped as a runtime
-								// callable wrapper.
-								factory.CreateInstance(IntPtr.Zero, ref iid, ref pUnknown);
-								dbeObjects.Add(Conversions.ToInteger(split[1]), RuntimeHelpers.GetObjectValue(Marshal.GetObjectForIUnknown(pUnknown)));
+								// A new instance is created and asked for IUnknown. Only when the
+								// factory succeeds is the pointer wrapped as a runtime callable
+								// wrapper, which holds its own reference, so the factory's is released.
+								if (factory.CreateInstance(IntPtr.Zero, ref iid, ref pUnknown) == 0)
+								{
+									dbeObjects.Add(Conversions.ToInteger(split[1]), RuntimeHelpers.GetObjectValue(Marshal.GetObjectForIUnknown(pUnknown)));
+									Marshal.Release(pUnknown);
+								}
 							}
 						}
 					}
 				}
 			}
+			Marshal.FreeHGlobal(numFetched);
 		}
 	}
 }
