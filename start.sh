@@ -8,7 +8,7 @@ export MONO_IOMAP=all
 export LOCALAPPDATA=${LOCALAPPDATA:-${XDG_DATA_HOME:-$HOME/.local/share}}
 # Mono keeps HKEY_LOCAL_MACHINE in /etc/mono/registry, which only root may write.
 [ "$(id -u)" = 0 ] || export MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$HOME/.mono/machine-registry}
-bin=001_RENLEZA/src/bin/Release/net48
+bin=RENLEZA/src/bin/Release/net48
 marking="stubs/MPrintPro/bin/Release/net48/MPrintPRO.exe stubs/ProjectComplete/bin/Release/net48/ProjectComplete.exe"
 ls "$bin/RENLEZA.exe" $marking >/dev/null 2>&1 || dotnet build RENLEZA.slnx -c Release -nologo -v q
 ./setup-printer.sh
