@@ -25,36 +25,36 @@ Public Module E3DatabaseExtensions
     End Function
 
     Public Function GetDbQuotes(connection As OleDbConnection) As DbQuotes
-        Dim bOpen As Boolean = False
+        Dim openedHere As Boolean = False
 
         ' Providers that report no quote literals leave both values as empty strings.
-        Dim ret As New DbQuotes With {.Prefix = String.Empty, .Suffix = String.Empty}
+        Dim quotes As New DbQuotes With {.Prefix = String.Empty, .Suffix = String.Empty}
         Try
 
             If connection.State <> ConnectionState.Open Then
                 connection.Open()
-                bOpen = True
+                openedHere = True
             End If
 
             Dim schemaTable As DataTable = connection.GetOleDbSchemaTable(OleDbSchemaGuid.DbInfoLiterals, Nothing)
 
             For Each row As DataRow In schemaTable.Rows
                 If String.Equals(row("LiteralName").ToString(), "Quote_Prefix") Then
-                    ret.Prefix = row("LiteralValue").ToString()
+                    quotes.Prefix = row("LiteralValue").ToString()
                 End If
                 If String.Equals(row("LiteralName").ToString(), "Quote_Suffix") Then
-                    ret.Suffix = row("LiteralValue").ToString()
+                    quotes.Suffix = row("LiteralValue").ToString()
                 End If
             Next
 
         Finally
             ' Closes only a connection this method opened itself; one that was already open stays
             ' open.
-            If bOpen AndAlso connection IsNot Nothing AndAlso connection.State <> ConnectionState.Closed Then connection.Close()
+            If openedHere AndAlso connection IsNot Nothing AndAlso connection.State <> ConnectionState.Closed Then connection.Close()
 
         End Try
 
-        Return ret
+        Return quotes
 
     End Function
 End Module
