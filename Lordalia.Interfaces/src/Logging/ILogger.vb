@@ -2,9 +2,9 @@ Namespace Logging
 Public Interface ILogger
 
 	' Methods
-    Sub [Log](level As LogLevel, message As String)
-    Sub [Log](level As LogLevel, message As String, e3ObjectId As Int32)
-    Sub [LogException](level As LogLevel, message As String, exception As Exception)
+    Sub Log(level As LogLevel, message As String)
+    Sub Log(level As LogLevel, message As String, e3ObjectId As Int32)
+    Sub LogException(level As LogLevel, message As String, exception As Exception)
 	Sub SetConfigurationFile(configFile As String)
 
 	' Properties

@@ -17,7 +17,7 @@ Public Interface IE3RepositoryBase
     Function IsProjectOpened() As Boolean
     Function GetProjectPath() As String
     Function GetProjectName() As String
-    Function [SaveJobAs](projectFilePath As String) As Boolean
+    Function SaveJobAs(projectFilePath As String) As Boolean
     Function OpenSingleUser(projectFilePath As String) As Boolean
     Function OpenMultiuser(projectName As String) As Boolean
     Sub CloseProject()
@@ -25,8 +25,8 @@ Public Interface IE3RepositoryBase
     Function JobGetGetterOptionHandlingMode() As GetterOptionHandlingMode
     Function JobSetGetterOptionHandlingMode(mode As GetterOptionHandlingMode) As GetterOptionHandlingMode
 
-    Sub [Highlight](e3Id As Integer)
-    Sub [Highlight](e3Ids As IEnumerable(Of Integer))
+    Sub Highlight(e3Id As Integer)
+    Sub Highlight(e3Ids As IEnumerable(Of Integer))
     Function SortArrayWithTreeSort(Of T)(data As T(), sortingOrder As SortingOrder, ParamArray keySelectors As Func(Of T, Object)()) As IEnumerable(Of T)
 
 End Interface
