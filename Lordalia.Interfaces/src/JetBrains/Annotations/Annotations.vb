@@ -18,8 +18,8 @@ Public NotInheritable Class StringFormatMethodAttribute
 
     Private m_FormatParameterName As String
 
-    Public Sub New(<NotNull> formatParameterName__1 As String)
-        FormatParameterName = formatParameterName__1
+    Public Sub New(<NotNull> formatParameterName As String)
+        Me.FormatParameterName = formatParameterName
     End Sub
 
     <NotNull>
@@ -56,8 +56,8 @@ Public NotInheritable Class AspRequiredAttributeAttribute
     ''' Attribute is set only here; its setter is private, so the value stays fixed once the
     ''' attribute is applied.
     ''' </summary>
-    Public Sub New(<NotNull> attribute__1 As String)
-        Attribute = attribute__1
+    Public Sub New(<NotNull> attribute As String)
+        Me.Attribute = attribute
     End Sub
 
     <NotNull>
@@ -86,8 +86,8 @@ Public NotInheritable Class AspTypePropertyAttribute
         End Set
     End Property
 
-    Public Sub New(createConstructorReferences__1 As Boolean)
-        CreateConstructorReferences = createConstructorReferences__1
+    Public Sub New(createConstructorReferences As Boolean)
+        Me.CreateConstructorReferences = createConstructorReferences
     End Sub
 End Class
 
@@ -97,8 +97,8 @@ Public NotInheritable Class RazorImportNamespaceAttribute
 
     Private m_Name As String
 
-    Public Sub New(<NotNull> name__1 As String)
-        Name = name__1
+    Public Sub New(<NotNull> name As String)
+        Me.Name = name
     End Sub
 
     <NotNull>
@@ -119,9 +119,9 @@ Public NotInheritable Class RazorInjectionAttribute
     Private m_Type As String
     Private m_FieldName As String
 
-    Public Sub New(<NotNull> type__1 As String, <NotNull> fieldName__2 As String)
-        Type = type__1
-        FieldName = fieldName__2
+    Public Sub New(<NotNull> type As String, <NotNull> fieldName As String)
+        Me.Type = type
+        Me.FieldName = fieldName
     End Sub
 
     <NotNull>
@@ -151,8 +151,8 @@ Public NotInheritable Class RazorDirectiveAttribute
 
     Private m_Directive As String
 
-    Public Sub New(<NotNull> directive__1 As String)
-        Directive = directive__1
+    Public Sub New(<NotNull> directive As String)
+        Me.Directive = directive
     End Sub
 
     <NotNull>
