@@ -36,7 +36,7 @@ namespace Lordalia.E3.Connectivity
         private int _e3Pid;
         private bool _avoidAutomaticClosing;
         private int _minBuild;
-        private IConnectToE3.E3ConnectionType _ConnectType;
+        private IConnectToE3.E3ConnectionType _connectType;
 
         #endregion
 
@@ -213,12 +213,12 @@ namespace Lordalia.E3.Connectivity
                         Log(ILogger.LogLevel.Debug, $"COM module enabled");
                     }
 
-                    var tmp = NewLateBinding.LateGet(e3App, null, "GetProcessProperty", new object[] { "ProcessID" }, null, null, null);
+                    var processIdProperty = NewLateBinding.LateGet(e3App, null, "GetProcessProperty", new object[] { "ProcessID" }, null, null, null);
                     // The process id is read back from the application and remembered. With
                     // KeepConnection on, later calls reconnect to this same instance.
-                    if (!int.TryParse(Conversions.ToString(tmp), out _lastConnectedE3ProcessId))
+                    if (!int.TryParse(Conversions.ToString(processIdProperty), out _lastConnectedE3ProcessId))
                     {
-                        throw new InvalidProcessIdException("Unable to cast process property to type 'Integer'", tmp);
+                        throw new InvalidProcessIdException("Unable to cast process property to type 'Integer'", processIdProperty);
                     }
 
                     if (CheckArchitectureContext)
@@ -288,7 +288,7 @@ namespace Lordalia.E3.Connectivity
         private object DoAutostartE3()
         {
             object e3Object;
-            object tmp;
+            object buildParts;
 
             if (ConnectType.HasFlag(IConnectToE3.E3ConnectionType.E3))
             {
@@ -323,12 +323,12 @@ namespace Lordalia.E3.Connectivity
                 }
             }
 
-            tmp = NewLateBinding.LateGet(NewLateBinding.LateGet(e3Object, null, "GetBuild", new object[0], null, null, null), null, "Split", new object[] { "-" }, null, null, null);
+            buildParts = NewLateBinding.LateGet(NewLateBinding.LateGet(e3Object, null, "GetBuild", new object[0], null, null, null), null, "Split", new object[] { "-" }, null, null, null);
             
             // The build string is split on '-' and its last part is compared. For example, "x-705"
             // gives 705. Builds below 710 are refused when more than one E3.series.exe process
             // exists.
-            if (Conversions.ToInteger(NewLateBinding.LateIndexGet(tmp, new object[] { Operators.SubtractObject(NewLateBinding.LateGet(tmp, null, "Length", new object[0], null, null, null), 1)}, null)) < 710)
+            if (Conversions.ToInteger(NewLateBinding.LateIndexGet(buildParts, new object[] { Operators.SubtractObject(NewLateBinding.LateGet(buildParts, null, "Length", new object[0], null, null, null), 1)}, null)) < 710)
             {
                 if (GetE3ProcessCount() > 1)
                 {
@@ -354,8 +354,8 @@ namespace Lordalia.E3.Connectivity
             // Counts every E3.series.exe process for any user or session, matching by the WMI
             // Caption value.
             var wmiQuery = new SelectQuery("Select * from Win32_Process Where Caption='E3.series.exe'");
-            using (var searchProcedure = new ManagementObjectSearcher(wmiQuery))
-            using (var processes = searchProcedure.Get())
+            using (var searcher = new ManagementObjectSearcher(wmiQuery))
+            using (var processes = searcher.Get())
             {
                 return processes.Count;
             }
@@ -367,8 +367,8 @@ namespace Lordalia.E3.Connectivity
 
             // Returns 0 when no process matches. If several match, the last one read wins.
             var wmiQuery = new SelectQuery("Select * from Win32_Process Where ProcessID='" + childProcessId + "'");
-            using (var searchProcedure = new ManagementObjectSearcher(wmiQuery))
-            using (var processes = searchProcedure.Get())
+            using (var searcher = new ManagementObjectSearcher(wmiQuery))
+            using (var processes = searcher.Get())
             {
                 foreach (ManagementObject item in processes)
                 {
@@ -387,12 +387,12 @@ namespace Lordalia.E3.Connectivity
             bool result = false;
             oldLocalServer = null;
 
-            Type oType = Type.GetTypeFromProgID("CT.Application");
-            if (oType != null)
+            Type type = Type.GetTypeFromProgID("CT.Application");
+            if (type != null)
             {
                 // The CLSID is written upper-case and wrapped in braces, which is the form used
                 // for key names under CLSID.
-                clsid = oType.GUID.ToString().ToUpper(CultureInfo.InvariantCulture);
+                clsid = type.GUID.ToString().ToUpper(CultureInfo.InvariantCulture);
                 if (clsid != "")
                 {
                     clsid = "{" + clsid + "}";
@@ -470,15 +470,15 @@ namespace Lordalia.E3.Connectivity
         private int GetBuild(object e3App)
         {
             int result;
-            string[] tmp;
-            int tmpBuild = 0;
+            string[] buildParts;
+            int build = 0;
 
-            tmp = (string[])NewLateBinding.LateGet(NewLateBinding.LateGet(e3App, null, "GetBuild", new object[0], null, null, null), null, "Split", new object[] { "-" }, null, null, null);
+            buildParts = (string[])NewLateBinding.LateGet(NewLateBinding.LateGet(e3App, null, "GetBuild", new object[0], null, null, null), null, "Split", new object[] { "-" }, null, null, null);
             // Only the second '-' part is used. For example, "a-1234-b" gives 1234. Fewer than two
             // parts, or a non-numeric part, gives -1.
-            if (tmp.Length >= 2 && int.TryParse(tmp[1], out tmpBuild))
+            if (buildParts.Length >= 2 && int.TryParse(buildParts[1], out build))
             {
-                result = tmpBuild;
+                result = build;
             }
             else
             {
@@ -492,10 +492,10 @@ namespace Lordalia.E3.Connectivity
             // The application's process id is fetched again to compare its bitness with the
             // client's. A mismatch throws ContextException.
             bool e3ProcessIs64Bit = EnvironmentHelper.Is64BitProcess(Conversions.ToInteger(NewLateBinding.LateGet(e3App, null, "GetProcessProperty", new object[] { "ProcessID" }, null, null, null)));
-            bool myProccessIs64Bit = EnvironmentHelper.Is64BitProcess();
-            if (e3ProcessIs64Bit != myProccessIs64Bit)
+            bool clientProcessIs64Bit = EnvironmentHelper.Is64BitProcess();
+            if (e3ProcessIs64Bit != clientProcessIs64Bit)
             {
-                if (myProccessIs64Bit)
+                if (clientProcessIs64Bit)
                 {
                     throw new ContextException("Client code is running in a 64bit context. E3.series is running in a 32bit context", E3ProcessId);
                 }
@@ -669,12 +669,12 @@ namespace Lordalia.E3.Connectivity
         {
             get
             {
-                return _ConnectType;
+                return _connectType;
             }
 
             set
             {
-                _ConnectType = value;
+                _connectType = value;
             }
         }
         #endregion
