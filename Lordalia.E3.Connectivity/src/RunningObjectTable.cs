@@ -58,7 +58,7 @@ namespace Lordalia.E3.Connectivity {
 			// Four bytes receive the count that IEnumMoniker.Next writes. The buffer is freed
 			// once the table has been read.
 			IntPtr numFetched = Marshal.AllocHGlobal(4);
-			object obj;
+			object runningObject;
 
 			CreateBindCtx(0, ref bindCtx);
 			bindCtx.GetRunningObjectTable(out rot);
@@ -75,24 +75,24 @@ namespace Lordalia.E3.Connectivity {
 					moniker.GetDisplayName(bindCtx, null, out name);
 					// Only names with exactly one colon are used, as in "!E3Application:1234",
 					// where the part after the colon is the process number.
-					var split = name.Split(':');
-					if(split.Length == 2)
+					var nameParts = name.Split(':');
+					if(nameParts.Length == 2)
                     {
 						// Name matching ignores case. A second entry with the same process number
 						// makes Dictionary.Add throw.
-						if(connectType.HasFlag(IConnectToE3.E3ConnectionType.E3) && Operators.CompareString(split[0].ToUpper(), "!E3APPLICATION", false) == 0 && Information.IsNumeric(split[1]))
+						if(connectType.HasFlag(IConnectToE3.E3ConnectionType.E3) && Operators.CompareString(nameParts[0].ToUpper(), "!E3APPLICATION", false) == 0 && Information.IsNumeric(nameParts[1]))
 						{
-							obj = null;
-							rot.GetObject(moniker, out obj);
-							e3Objects.Add(Conversions.ToInteger(split[1]), RuntimeHelpers.GetObjectValue(obj));
+							runningObject = null;
+							rot.GetObject(moniker, out runningObject);
+							e3Objects.Add(Conversions.ToInteger(nameParts[1]), RuntimeHelpers.GetObjectValue(runningObject));
 						}
-						else if(connectType.HasFlag(IConnectToE3.E3ConnectionType.Dbe) && Operators.CompareString(split[0].ToUpper(), "!E3DBEAPPLICATIONFACTORY", false) == 0 && Information.IsNumeric(split[1]))
+						else if(connectType.HasFlag(IConnectToE3.E3ConnectionType.Dbe) && Operators.CompareString(nameParts[0].ToUpper(), "!E3DBEAPPLICATIONFACTORY", false) == 0 && Information.IsNumeric(nameParts[1]))
 						{
-							obj = null;
-							rot.GetObject(moniker, out obj);
+							runningObject = null;
+							rot.GetObject(moniker, out runningObject);
 							// The cast throws when the object does not implement IClassFactory, so
 							// the type test below is always true.
-							IClassFactory factory = (IClassFactory)obj;
+							IClassFactory factory = (IClassFactory)runningObject;
 							if (factory is IClassFactory)
 							{
 								Guid iid = new Guid("00000000-0000-0000-C000-000000000046"); // IID_IUnknown
@@ -101,7 +101,7 @@ namespace Lordalia.E3.Connectivity {
 								// wrapper, which holds its own reference, so the factory's is released.
 								if (factory.CreateInstance(IntPtr.Zero, ref iid, ref pUnknown) == 0)
 								{
-									dbeObjects.Add(Conversions.ToInteger(split[1]), RuntimeHelpers.GetObjectValue(Marshal.GetObjectForIUnknown(pUnknown)));
+									dbeObjects.Add(Conversions.ToInteger(nameParts[1]), RuntimeHelpers.GetObjectValue(Marshal.GetObjectForIUnknown(pUnknown)));
 									Marshal.Release(pUnknown);
 								}
 							}
