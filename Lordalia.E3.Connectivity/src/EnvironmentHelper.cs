@@ -1,12 +1,7 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Runtime.ConstrainedExecution;
 using System.Runtime.InteropServices;
 using System.Diagnostics;
-using System.Runtime;
-using System.Runtime.Remoting;
-using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace Lordalia.E3.Connectivity
 {
@@ -24,7 +19,7 @@ namespace Lordalia.E3.Connectivity
 		private static extern IntPtr GetCurrentProcess();
 
 		/// <summary>
-		/// The is w 6 4 process
+		/// The is WOW64 process
 		/// </summary>
 		[DllImport("kernel32.dll", EntryPoint = "IsWow64Process", SetLastError = true)]
 		private static extern bool IsWow64Process([In()] IntPtr hSourceProcessHandle, [MarshalAs(UnmanagedType.Bool)] out bool isWow64);
@@ -73,15 +68,15 @@ namespace Lordalia.E3.Connectivity
 				// If IsWow64Process cannot be found, the process is reported as not 64-bit.
 				if (DoesWin32MethodExist("kernel32.dll", "IsWow64Process"))
 				{
-					bool win32BoolResult = false;
+					bool isWow64 = false;
 					// A failed call counts as not 64-bit. On a 64-bit system, a process that does
 					// not run under WOW64 is native 64-bit.
 					using (Process process = Process.GetProcessById(procId))
 					{
-						if (!IsWow64Process(process.Handle, out win32BoolResult))
+						if (!IsWow64Process(process.Handle, out isWow64))
 							return false;
 					}
-					return !win32BoolResult;
+					return !isWow64;
 				}
 			}
 			// On a 32-bit system every process is 32-bit.
@@ -99,8 +94,8 @@ namespace Lordalia.E3.Connectivity
 			{
 				if (!DoesWin32MethodExist("kernel32.dll", "IsWow64Process"))
 					return false;
-				bool win32BoolResult;
-				return IsWow64Process(GetCurrentProcess(), out win32BoolResult) && win32BoolResult;
+				bool isWow64;
+				return IsWow64Process(GetCurrentProcess(), out isWow64) && isWow64;
 			}
 			return true;
 		}
