@@ -245,12 +245,12 @@ namespace Lordalia.E3.Utilities.AttributeDefinition
 
             // Owner rows start right after the 18 fixed rows, and the array was sized to fit
             // exactly that many.
-            int count = 19;
+            int row = 19;
             foreach (var owner in Owners)
             {
-                output[count, 1] = OwnerString;
-                output[count, 2] = ((int)owner).ToString();
-                count++;
+                output[row, 1] = OwnerString;
+                output[row, 2] = ((int)owner).ToString();
+                row++;
             }
 
             return output;
