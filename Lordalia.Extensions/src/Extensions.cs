@@ -19,13 +19,13 @@ namespace Lordalia.Extensions
 
         private class CultureRunner : IDisposable
         {
-            private CultureInfo _currentCulture;
+            private CultureInfo _previousCulture;
 
             public CultureRunner(CultureInfo culture)
             {
                 // The previous culture is captured before switching, so Dispose restores it.
                 // Disposing on another thread would set that thread's culture instead.
-                _currentCulture = Thread.CurrentThread.CurrentCulture;
+                _previousCulture = Thread.CurrentThread.CurrentCulture;
                 Thread.CurrentThread.CurrentCulture = culture;
             }
 
@@ -39,7 +39,7 @@ namespace Lordalia.Extensions
             {
                 if (disposing)
                 {
-                    Thread.CurrentThread.CurrentCulture = _currentCulture;
+                    Thread.CurrentThread.CurrentCulture = _previousCulture;
                 }
             }
         }
