@@ -34,8 +34,7 @@ Namespace Translation
 				' Nothing and empty texts are skipped, so GetString never receives them from here.
 				If control.Text IsNot Nothing AndAlso control.Text <> "" Then
 					' translate labels, groups and buttons 
-					Dim TranslatedString As String = Translator.GetString(control.Text)
-					control.Text = TranslatedString
+					control.Text = Translator.GetString(control.Text)
 				End If
 			End If
 
@@ -172,8 +171,8 @@ Namespace Translation
 			End If
 			'---- Recursive function
 			If TypeOf item Is ToolStripDropDownItem Then
-				For Each item2 As Object In item.DropDownItems
-					TranslateToolStripMenuItem(item2)
+				For Each dropDownItem As Object In item.DropDownItems
+					TranslateToolStripMenuItem(dropDownItem)
 				Next
 			End If
 		End Sub
@@ -186,7 +185,7 @@ Namespace Translation
 				End If
 				' A string Value is replaced by its translation. After this, the value of a
 				' selected item is the translated text, not the original one.
-				If TypeOf radioGroupItem.value Is String Then
+				If TypeOf radioGroupItem.Value Is String Then
 					If radioGroupItem.Value IsNot Nothing AndAlso radioGroupItem.Value <> "" Then
 						radioGroupItem.Value = Translator.GetString(radioGroupItem.Value)
 					End If
@@ -225,11 +224,11 @@ Namespace Translation
 		End Sub
 		Private Sub TranslateToolStripDropDownItemCollection(ByVal item As Object)
 			If item.ToString() <> "System.Windows.Forms.ToolStripSeparator" Then
-				For Each item2 As Object In item.DropDownItems
-					TranslateToolStripDropDownItemCollection(item2)
+				For Each dropDownItem As Object In item.DropDownItems
+					TranslateToolStripDropDownItemCollection(dropDownItem)
 					' Deeper levels are handled first. The item's own text is then translated
 					' without an empty check.
-					item2.Text = Translator.GetString(item2.Text)
+					dropDownItem.Text = Translator.GetString(dropDownItem.Text)
 				Next
 			End If
 		End Sub
