@@ -54,9 +54,9 @@ Public Class XMLTranslationSource
                 Else
                     customDir = Functions.GetDissolvedPath(customDir)
                 End If
-                Dim customFn2 = Path.GetFileName(customFilename)
-                If customFn2 = "" Then customFn2 = customFn
-                customFn = Path.Combine(customDir, customFn2)
+                Dim customName = Path.GetFileName(customFilename)
+                If customName = "" Then customName = customFn
+                customFn = Path.Combine(customDir, customName)
             End If
             If (File.Exists(customFn)) Then
                 _customFilename = customFn
@@ -312,8 +312,8 @@ Public Class XMLTranslationSource
                 ' seeded with "". The result then still lists all keys before the custom texts
                 ' override them.
                 If ret.Count = 0 Then
-                    For Each obj In _keysMap.Clone.Keys
-                        ret.Add(obj.ToString(), "")
+                    For Each key In _keysMap.Clone.Keys
+                        ret.Add(key.ToString(), "")
                     Next
                 End If
                 For Each node As XmlNode In nodes
@@ -324,9 +324,9 @@ Public Class XMLTranslationSource
                     End If
                 Next
             ElseIf ret.Count Then
-                For Each obj In _customKeysMap.Clone.Keys
-                    If Not ret.ContainsKey(obj.ToString()) Then
-                        ret.Add(obj.ToString(), "")
+                For Each key In _customKeysMap.Clone.Keys
+                    If Not ret.ContainsKey(key.ToString()) Then
+                        ret.Add(key.ToString(), "")
                     End If
                 Next
             End If
