@@ -32,10 +32,10 @@ Public Class TranslationTests
     <Fact>
     Public Sub GetString_TranslatesAndFillsArgumentsAndControlCharacters()
         Dim lng = WriteLng("E3.ETPrint.lng", Dict("49", "Page %s of %s", "Seite %s von %s\nEnde\tx"))
-        Dim tm As New Translator(New XMLTranslationSource(lng), "49")
+        Dim german As New Translator(New XMLTranslationSource(lng), "49")
 
-        Assert.Equal("Seite 2 von 5" & vbCrLf & "Ende" & vbTab & "x", tm.GetString("Page %s of %s", New Object() {2, 5}))
-        Assert.Equal("Seite 3 von " & vbCrLf & "Ende" & vbTab & "x", tm.GetString("Page %s of %s", "3"))
+        Assert.Equal("Seite 2 von 5" & vbCrLf & "Ende" & vbTab & "x", german.GetString("Page %s of %s", New Object() {2, 5}))
+        Assert.Equal("Seite 3 von " & vbCrLf & "Ende" & vbTab & "x", german.GetString("Page %s of %s", "3"))
 
         ' Russian text keeps its letters, whatever the code page of the culture it sets.
         Dim ru = WriteLng("ru.lng", Dict("7", "Save", "Сохранить изменения"))
