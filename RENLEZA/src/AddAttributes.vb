@@ -74,7 +74,7 @@ Public Class AddAttributes
                             Dim uniqueValue As Integer = 0
                             ' The sixth field is optional. When it is missing or not recognized, the
                             ' value is 0 (NOENTRY).
-                            If arrAttrib.Length > 5 Then uniqueValue = GetUniqueValueUniqueValue(arrAttrib(5))
+                            If arrAttrib.Length > 5 Then uniqueValue = GetUniqueValue(arrAttrib(5))
                             AddAttributeDefinition(oAttDef, strName, owners, type, [single], uniqueValue)
 
                             'Update lists
@@ -201,7 +201,7 @@ Public Class AddAttributes
     ''' <summary>
     ''' Returns 0 to 5. AddAttributeDefinition casts the result to UniqueValue.
     ''' </summary>
-    Private Function GetUniqueValueUniqueValue(ByVal strUniqueValue As String) As Integer
+    Private Function GetUniqueValue(ByVal strUniqueValue As String) As Integer
         Dim uniqueValue As Integer = 0
         'Unique values
         If strUniqueValue.ToUpper = "NOENTRY" Then
