@@ -71,12 +71,12 @@ Namespace Database
             Next
 
             'Columns of the component table that are not attributes
-            Dim componentTableColumnNames As String() = {"ENTRY", "ENTRYTYP", "ID", "VSTATUS", "DATEMAIN", "DEVICELETTERCODE", "FLAGS", "LASTUPDT", "LPNTR", "MPNTR", "SPNTR", "VERSION", "VERSIONTEXT"}
+            Dim nonAttributeColumnNames As String() = {"ENTRY", "ENTRYTYP", "ID", "VSTATUS", "DATEMAIN", "DEVICELETTERCODE", "FLAGS", "LASTUPDT", "LPNTR", "MPNTR", "SPNTR", "VERSION", "VERSIONTEXT"}
             ' Every ComponentData column not in the fixed list counts as an attribute. The check
             ' upper-cases the name, but the name is added as the table spells it.
-            Dim componentTableColumnNames2 = factory.CreateE3ComponentsDbRepo(_componentConnectionString, _componentTableSchema).GetTableColumnNames("ComponentData")
-            For Each name In componentTableColumnNames2
-                If Not componentTableColumnNames.Contains(name.ToUpperInvariant) Then componentAttributeList.Add(name)
+            Dim componentTableColumnNames = factory.CreateE3ComponentsDbRepo(_componentConnectionString, _componentTableSchema).GetTableColumnNames("ComponentData")
+            For Each name In componentTableColumnNames
+                If Not nonAttributeColumnNames.Contains(name.ToUpperInvariant) Then componentAttributeList.Add(name)
             Next
 
             ' Distinct uses the default string comparison, so names that differ only in case both
