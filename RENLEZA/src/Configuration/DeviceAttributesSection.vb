@@ -9,8 +9,7 @@ Namespace Configuration
             ' translated "Device" text.
             Attributes = IniFile.GetSection(fileName, "DeviceAttributes").ToArray.Select(
                 Function(n)
-                    Dim da As DeviceAttribute = New DeviceAttribute(CType(n, String), Mainmod.tm.GetString("Device"))
-                    Return da
+                    Return New DeviceAttribute(CType(n, String), Mainmod.tm.GetString("Device"))
                 End Function).ToArray
         End Sub
 

@@ -69,8 +69,7 @@ Public Class CsvExportProjectComplete
                 End If
 
                 For Each pcProperty In allProjectCompleteVisibleProperties
-                    Dim text = devicePage.Device.GetAttribute(pcProperty.ToUniqueString())
-                    csv.WriteField(text)
+                    csv.WriteField(devicePage.Device.GetAttribute(pcProperty.ToUniqueString()))
                 Next
 
                 ' One field is written for every chosen property. The header writes a name only
