@@ -42,8 +42,7 @@ Namespace InternalTools
 			Get
 				If IO.File.Exists(FileName) Then
 					Try
-						Dim fInfo As New FileSystemRight(New FileInfo(FileName))
-						Return fInfo
+						Return New FileSystemRight(New FileInfo(FileName))
 					Catch ex As Exception
 
 					End Try
@@ -152,7 +151,7 @@ Namespace InternalTools
 				'3.) Liegt eine config-Datei im Anwendungsdatenverzeichnis
 				configFilePath = Environment.GetFolderPath(specialFolder)
 
-				configFilePath = Path.Combine(configFilePath, $"Lordalia")
+				configFilePath = Path.Combine(configFilePath, "Lordalia")
 				configFilePath = Path.Combine(configFilePath, assemblyName)
 
 				configFile = GetConfigurationFileFromPath(assemblyName, configFilePath, alternativeConfigFileName)
@@ -162,7 +161,7 @@ Namespace InternalTools
 			Next
 
 			'4.) oder liegt sie direkt im Programmverzeichnis
-			configFilePath = CStr(System.Reflection.Assembly.GetExecutingAssembly().Location)
+			configFilePath = System.Reflection.Assembly.GetExecutingAssembly().Location
 			configFilePath = Path.GetDirectoryName(configFilePath)
 
 			configFile = GetConfigurationFileFromPath(assemblyName, configFilePath, alternativeConfigFileName)
@@ -245,7 +244,7 @@ Namespace InternalTools
 
 			Dim configFileName As String
 			configFileName = Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
-			configFileName = Path.Combine(configFileName, $"Lordalia")
+			configFileName = Path.Combine(configFileName, "Lordalia")
 			configFileName = Path.Combine(configFileName, assemblyName)
 			configFileName = Path.Combine(configFileName, configurationFileName)
 
