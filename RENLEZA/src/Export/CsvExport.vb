@@ -28,11 +28,11 @@ Namespace Export
                     ' Writes one line per dataset, with its texts joined with no separator. Line
                     ' breaks inside the texts become spaces, so each dataset stays on a single output
                     ' line.
-                    Dim ets As String = ""
+                    Dim line As String = ""
                     For Each s In ed.Texts
-                        ets += s
+                        line += s
                     Next
-                    sw.WriteLine(ets.Replace(Environment.NewLine, " "))
+                    sw.WriteLine(line.Replace(Environment.NewLine, " "))
                 Next
             End Using
             _trigger.MethodParameters("FileName") = _fileName
@@ -199,7 +199,7 @@ Namespace Export
             Me._misFileName = misFileName
         End Sub
 
-        Public Sub Open(direct_print As Boolean)
+        Public Sub Open(directPrint As Boolean)
             If Not File.Exists(Environment.ExpandEnvironmentVariables(_mPrintProExecutable)) Then
                 MsgBox(Mainmod.tm.GetString("The local M-Print PRO installation path could not be found!"), MsgBoxStyle.Critical)
                 Return
@@ -210,7 +210,7 @@ Namespace Export
 
             ' The -p switch is passed only for direct printing. Otherwise the tool just opens the
             ' CSV with the given import filter.
-            If direct_print = True Then
+            If directPrint = True Then
                 proc.StartInfo.Arguments = """" + _csvFileName + """" + " -ImportFilter:" + """" + _misFileName + """" + " -p"
             Else
                 proc.StartInfo.Arguments = """" + _csvFileName + """" + " -ImportFilter:" + """" + _misFileName + """"
