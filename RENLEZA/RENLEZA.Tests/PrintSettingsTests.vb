@@ -58,7 +58,7 @@ Public Class PrintSettingsTests
     <Fact>
     Public Sub IsFilteredDueToExclude_MatchesTheExcludedPatterns()
         Using form As New PrintSettings()
-            Dim ignored = CType(GetType(PrintSettings).GetField("_lstPatsIgnore", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), Hashtable)
+            Dim ignored = CType(GetType(PrintSettings).GetField("_ignoredPatterns", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), Hashtable)
             ignored.Add("K*", 0)
             ignored.Add("^X\d", 0)
             Assert.True(Invoke(form, "IsFilteredDueToExclude", "K12"))

@@ -67,7 +67,7 @@ Partial Public Class PrintSettings
 
             ' The ignore list is cleared on each run, so patterns from an earlier run do not carry
             ' over.
-            _lstPatsIgnore.Clear()
+            _ignoredPatterns.Clear()
 
             ' This check comes after the objects are created, so the Finally block still releases
             ' them on this return.
@@ -431,7 +431,7 @@ Partial Public Class PrintSettings
             ' is not cleared in this method, this also covers entries that were already in it on
             ' entry.
             If chkSuppressDuplicateLabels.Checked Then
-                SuppressDuplicatLables(sortTable)
+                SuppressDuplicateLabels(sortTable)
             End If
             ' True is returned even when the filters left no entries in sortTable.
             Return True

@@ -116,7 +116,7 @@ Partial Public Class PrintSettings
         Dim myDataBase As ETDataSetBase
 
         Dim foundLine As Boolean
-        Dim myPrintBase As New ETPrintBase(CInt(_intMeasure))
+        Dim myPrintBase As New ETPrintBase(CInt(_measureUnit))
 
         Dim mySortableHash As Object = Nothing
         Dim maxAttribCount As Integer = 0
@@ -168,9 +168,9 @@ Partial Public Class PrintSettings
             ' Each grid text must be unique, because Hashtable.Add throws on a repeated key.
             lstP.Add(row(COLTEXT), row(COLCOUNT))
 
-            ' Wenn Text ausgeschlossen ist Liste _lstPatsIgnore damit Anfüllen
+            ' Wenn Text ausgeschlossen ist Liste _ignoredPatterns damit Anfüllen
             If row(COLCOUNT) = 0 Then
-                _lstPatsIgnore.Add(row(COLTEXT), 0)
+                _ignoredPatterns.Add(row(COLTEXT), 0)
             End If
         Next
 
@@ -185,17 +185,17 @@ Partial Public Class PrintSettings
 
         ' A factor of 0 also puts "*" on the exclusion list.
         If NumericUpDownMultiply.Value = 0 Then
-            _lstPatsIgnore.Add("*", 0)
+            _ignoredPatterns.Add("*", 0)
         End If
 
         If mySortableHash IsNot Nothing Then
             For i As Integer = 0 To UBound(mySortableHash)
-                myDataBase = New ETDataSetBase(CType(mySortableHash(i, maxAttribCount + 1), SortDeviceDesignation), _intMeasure)
+                myDataBase = New ETDataSetBase(CType(mySortableHash(i, maxAttribCount + 1), SortDeviceDesignation), _measureUnit)
                 ' txtFontSize.Text must convert to Single, because CSng throws on non-numeric
                 ' text.
                 myDataBase.SetFont(cmbFontName.Text, _
                                    CSng(txtFontSize.Text), _
-                                   CInt(_intMeasure), _
+                                   CInt(_measureUnit), _
                                    chkBold.Checked, _
                                    False)
 
@@ -369,8 +369,8 @@ Partial Public Class PrintSettings
                     Dim tmpSortDev As New SortDeviceDesignation()
                     ' "#" in the grid text stands for a line break on the label.
                     tmpSortDev.SetAttribute(prop.ToUniqueString(), row(COLTEXT).Replace("#", Environment.NewLine))
-                    myDataBase = New ETDataSetBase(tmpSortDev, _intMeasure)
-                    myDataBase.SetFont(cmbFontName.Text, CSng(txtFontSize.Text), CInt(_intMeasure), chkBold.Checked, False)
+                    myDataBase = New ETDataSetBase(tmpSortDev, _measureUnit)
+                    myDataBase.SetFont(cmbFontName.Text, CSng(txtFontSize.Text), CInt(_measureUnit), chkBold.Checked, False)
                     myDataBase.addTextLine(row(COLTEXT).Replace("#", Environment.NewLine))
                     If rbAlignLeft.Checked Then
                         myDataBase.HoriAlign = ETDataSetBase.TextAlignment.left
@@ -409,7 +409,7 @@ Partial Public Class PrintSettings
     ''' attribute, and drops later repeats. Order is kept. The caller's list is cleared and refilled
     ''' in place.
     ''' </summary>
-    Private Sub SuppressDuplicatLables(ByRef sortTable As List(Of SortDeviceDesignation))
+    Private Sub SuppressDuplicateLabels(ByRef sortTable As List(Of SortDeviceDesignation))
 
         Dim foundLabels As New ArrayList()
         Dim allDevices() As SortDeviceDesignation = sortTable.ToArray()
@@ -452,7 +452,7 @@ Partial Public Class PrintSettings
     ''' regular expressions when those are on.
     ''' </summary>
     Private Function IsFilteredDueToExclude(text As String) As Boolean
-        For Each pattern As String In _lstPatsIgnore.Keys
+        For Each pattern As String In _ignoredPatterns.Keys
             If chkRegEx.Checked Then
                 If New Regex(pattern.Replace("*", "/*")).Match(text).Captures.Count > 0 Then Return True
             ElseIf MatchesFilter(pattern, text) Then

@@ -78,7 +78,7 @@ Partial Public Class PrintSettings
                                     ' Arguments are positional: rows and columns come before the
                                     ' four spacings, and the horizontal and vertical distances sit
                                     ' between upper/lower and left/right, unlike the form's order.
-                                    etPrintBase.Print(_intMeasure, Convert.ToInt32(NumericUpDownLine.Value), Convert.ToInt32(NumericUpDownColumn.Value), up, Lower, hcm, vcm, left, right, width, height, 0)
+                                    etPrintBase.Print(_measureUnit, Convert.ToInt32(NumericUpDownLine.Value), Convert.ToInt32(NumericUpDownColumn.Value), up, Lower, hcm, vcm, left, right, width, height, 0)
                                 End Sub)
 
             DoExport(exportFunctions, False)

@@ -108,13 +108,13 @@ Partial Public Class PrintSettings
     ''' order is not fixed. Add throws on a duplicate key, and a lookup of an absent key returns
     ''' Nothing.
     ''' </summary>
-    Private ReadOnly _lstPatsIgnore As Hashtable
+    Private ReadOnly _ignoredPatterns As Hashtable
     ''' <summary>
     ''' This field is not ReadOnly, so the unit can change while the form is open. The same
     ''' number means a different length under each unit: a width of 2 read as Inch is 50.8 read
     ''' as Millimeter, because 1 inch = 25.4 mm.
     ''' </summary>
-    Private _intMeasure As GraphicsUnit
+    Private _measureUnit As GraphicsUnit
 
     ''' <summary>
     ''' SortedList is non-generic, so keys and values come back as Object and need a cast. It
@@ -176,7 +176,7 @@ Partial Public Class PrintSettings
         InitializeComponent()
         _configuration = New Configuration.Configuration()
         _mPrintProMarkerAttributes = New List(Of RENLEZA.Data.BaseAttribute)
-        _lstPatsIgnore = New Hashtable
+        _ignoredPatterns = New Hashtable
         _assignments = New SortedList
         _t1 = New Timer
         ' Until a configuration says otherwise: millimetres, terminals by their strip name.
@@ -454,7 +454,7 @@ Partial Public Class PrintSettings
     End Sub
 
     Private Sub rbUnit_CheckedChanged(sender As Object, e As EventArgs) Handles rbmm.CheckedChanged, rbinch.CheckedChanged
-        If DirectCast(sender, RadioButton).Checked Then _intMeasure = CType(CInt(DirectCast(sender, RadioButton).Tag), GraphicsUnit)
+        If DirectCast(sender, RadioButton).Checked Then _measureUnit = CType(CInt(DirectCast(sender, RadioButton).Tag), GraphicsUnit)
     End Sub
 
     Private Sub rbTerminal_CheckedChanged(sender As Object, e As EventArgs) Handles rbTerminalName.CheckedChanged, rbTerminalNameNumber.CheckedChanged, rbTerminalNumber.CheckedChanged
