@@ -72,8 +72,8 @@ Public Class PrintSettingsTests
     <Theory>
     <InlineData("2,5")>
     <InlineData("2.5")>
-    Public Sub CaclDbl_ReadsBothDecimalMarks(text As String)
-        Assert.Equal(2.5, Invoke(Nothing, "CaclDbl", text))
+    Public Sub ParseNumber_ReadsBothDecimalMarks(text As String)
+        Assert.Equal(2.5, Invoke(Nothing, "ParseNumber", text))
     End Sub
 
     ''' <summary>

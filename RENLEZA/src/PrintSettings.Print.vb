@@ -23,13 +23,13 @@ Partial Public Class PrintSettings
             Cursor = Cursors.WaitCursor
 
             ' List of SortDeviceDesignation 
-            Dim lstSortDev As New List(Of SortDeviceDesignation)()
+            Dim sortDeviceDesignations As New List(Of SortDeviceDesignation)()
             ' Obtain list of SortDeviceDesignation
-            If Not GetSortDeviceDesignations(lstSortDev, outputForProjectComplete) Then
+            If Not GetSortDeviceDesignations(sortDeviceDesignations, outputForProjectComplete) Then
                 Return False
             End If
 
-            Dim etPrintBase As ETPrintBase = GetPrintBase(lstSortDev)
+            Dim etPrintBase As ETPrintBase = GetPrintBase(sortDeviceDesignations)
 
             If etPrintBase.datacount = 0 Then
                 MsgBox(tm.GetString("Keine Etikettendaten gefunden!") & vbCr & tm.GetString("Diese wurden gefiltert oder durch die Datenauswahl ausgeschlossen!"), MsgBoxStyle.Exclamation)
@@ -62,23 +62,23 @@ Partial Public Class PrintSettings
             ' has been gathered.
             exportFunctions.Add(Sub(etPrintBase As ETPrintBase)
                                     ' Define label spacing
-                                    Dim up As Single = CaclDbl(txtUpperSpace.Text)
-                                    Dim Lower As Single = CaclDbl(txtLowerSpace.Text)
-                                    Dim left As Single = CaclDbl(txtLeftSpace.Text)
-                                    Dim right As Single = CaclDbl(txtRightSpace.Text)
+                                    Dim upperSpace As Single = ParseNumber(txtUpperSpace.Text)
+                                    Dim lowerSpace As Single = ParseNumber(txtLowerSpace.Text)
+                                    Dim leftSpace As Single = ParseNumber(txtLeftSpace.Text)
+                                    Dim rightSpace As Single = ParseNumber(txtRightSpace.Text)
 
                                     ' Define label dimensions
-                                    Dim width As Single = CaclDbl(txtWidth.Text)
-                                    Dim height As Single = CaclDbl(txtHeight.Text)
-                                    Dim hcm As Single = CaclDbl(txt_hori_distance.Text)
-                                    Dim vcm As Single = CaclDbl(txt_vert_distance.Text)
+                                    Dim width As Single = ParseNumber(txtWidth.Text)
+                                    Dim height As Single = ParseNumber(txtHeight.Text)
+                                    Dim horizontalDistance As Single = ParseNumber(txt_hori_distance.Text)
+                                    Dim verticalDistance As Single = ParseNumber(txt_vert_distance.Text)
 
                                     'Print out label direct
                                     etPrintBase.AskForPrinter = AskForPrinter
                                     ' Arguments are positional: rows and columns come before the
                                     ' four spacings, and the horizontal and vertical distances sit
                                     ' between upper/lower and left/right, unlike the form's order.
-                                    etPrintBase.Print(_measureUnit, Convert.ToInt32(NumericUpDownLine.Value), Convert.ToInt32(NumericUpDownColumn.Value), up, Lower, hcm, vcm, left, right, width, height, 0)
+                                    etPrintBase.Print(_measureUnit, Convert.ToInt32(NumericUpDownLine.Value), Convert.ToInt32(NumericUpDownColumn.Value), upperSpace, lowerSpace, horizontalDistance, verticalDistance, leftSpace, rightSpace, width, height, 0)
                                 End Sub)
 
             DoExport(exportFunctions, False)
@@ -91,7 +91,7 @@ Partial Public Class PrintSettings
     ''' <summary>
     ''' Reads a number typed with either decimal mark, so "2,5" and "2.5" both give 2.5.
     ''' </summary>
-    Private Shared Function CaclDbl(text As String) As Double
+    Private Shared Function ParseNumber(text As String) As Double
         Return Double.Parse(text.Replace(","c, "."c), Globalization.CultureInfo.InvariantCulture)
     End Function
 
