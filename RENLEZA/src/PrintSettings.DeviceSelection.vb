@@ -34,7 +34,7 @@ Partial Public Class PrintSettings
 
         Try
 
-            Dim listOfExsitingIDs As New ArrayList
+            Dim deviceIds As New ArrayList
 
             ' The job and the helper objects are created once and re-pointed with SetId for every
             ' id, instead of creating one object per device. Each one is released in the Finally
@@ -53,7 +53,7 @@ Partial Public Class PrintSettings
             componentClone = job.CreateDeviceObject()
 
             ' The in-out parameters for IronPython Cannot be passed correctly from VB.NET dynamic!
-            Dim device_ids As System.Array = Nothing
+            Dim projectDeviceIds As System.Array = Nothing
 
             ' This field and _defaultFilterAttributeValue are set from the form on every run,
             ' before any early return.
@@ -79,75 +79,75 @@ Partial Public Class PrintSettings
             If chkOpenedSheetsOnly.Checked Then
 
                 ' check only devices on open sheets
-                Dim sheet_ids As System.Array = Nothing
-                Dim symbol_ids As System.Array = Nothing
-                Dim component_ids As System.Array = Nothing
+                Dim sheetIds As System.Array = Nothing
+                Dim symbolIds As System.Array = Nothing
+                Dim embeddedSheetIds As System.Array = Nothing
 
                 ' Each Get...Ids call fills the array and returns the count. The loop runs from 1
                 ' to that count, so it relies on the filled array starting at index 1.
-                For SheetId As Integer = 1 To job.GetSheetIds(sheet_ids)
-                    sheet.SetId(sheet_ids(SheetId))
+                For sheetIndex As Integer = 1 To job.GetSheetIds(sheetIds)
+                    sheet.SetId(sheetIds(sheetIndex))
                     If sheet.Visible = 1 Then
                         ' Scan sheet for devices and symbols
 
                         ' insert devices in sheet if visible
-                        For SymbolId As Integer = 1 To sheet.GetSymbolIds(symbol_ids)
-                            device.SetId(symbol_ids(SymbolId))
-                            Dim DevId As Integer
+                        For symbolIndex As Integer = 1 To sheet.GetSymbolIds(symbolIds)
+                            device.SetId(symbolIds(symbolIndex))
+                            Dim deviceId As Integer
                             ' When the symbol belongs to a connector with inserts, the
                             ' connector-with-inserts id is used, so all of its inserts end up as
                             ' one entry.
                             If device.IsConnWithInsertsPart = 1 Then
-                                DevId = device.GetConnWithInsertsId()
+                                deviceId = device.GetConnWithInsertsId()
                             Else
-                                DevId = device.GetId()
+                                deviceId = device.GetId()
                             End If
                             ' Id 0 is skipped, so only symbols that resolve to a device are
                             ' listed.
-                            If DevId <> 0 Then
+                            If deviceId <> 0 Then
                                 ' A device can have several symbols on the open sheets. This check
                                 ' keeps each id once, at the cost of a linear scan of the list per
                                 ' symbol.
-                                If Not listOfExsitingIDs.Contains(DevId) Then
+                                If Not deviceIds.Contains(deviceId) Then
                                     ' insert only devices if not already in list
-                                    listOfExsitingIDs.Add(DevId)
+                                    deviceIds.Add(deviceId)
                                 End If
                             End If
-                        Next SymbolId
+                        Next symbolIndex
 
                         ' insert devices in embedded diagram but only if sheet visible
                         ' -> avoid multiplication of devices
                         ' check only devices on open sheets
                         ' iterate sheet inside sheet as embedded diagram
-                        For EmbeddedSheetId As Integer = 1 To sheet.GetEmbeddedSheetIds(component_ids)
+                        For embeddedSheetIndex As Integer = 1 To sheet.GetEmbeddedSheetIds(embeddedSheetIds)
                             ' The same sheet object is re-pointed to each embedded sheet. This
                             ' works because the For bound was evaluated once, and the outer loop
                             ' sets the id again on its next pass.
-                            sheet.SetId(component_ids(EmbeddedSheetId))
-                            For SymbolId As Integer = 1 To sheet.GetSymbolIds(symbol_ids)
-                                device.SetId(symbol_ids(SymbolId))
-                                Dim intTemp As Integer = device.GetId()
-                                If intTemp <> 0 Then
-                                    If Not listOfExsitingIDs.Contains(intTemp) Then
-                                        ' This adds the same value that intTemp already holds.
-                                        listOfExsitingIDs.Add(CInt(device.GetId()))
+                            sheet.SetId(embeddedSheetIds(embeddedSheetIndex))
+                            For symbolIndex As Integer = 1 To sheet.GetSymbolIds(symbolIds)
+                                device.SetId(symbolIds(symbolIndex))
+                                Dim embeddedDeviceId As Integer = device.GetId()
+                                If embeddedDeviceId <> 0 Then
+                                    If Not deviceIds.Contains(embeddedDeviceId) Then
+                                        ' This adds the same value that embeddedDeviceId already holds.
+                                        deviceIds.Add(CInt(device.GetId()))
                                     End If
                                 End If
-                            Next SymbolId
-                        Next EmbeddedSheetId
+                            Next symbolIndex
+                        Next embeddedSheetIndex
                     End If
-                Next SheetId
+                Next sheetIndex
             Else
                 ' check all devices in project
-                For DeviceId As Integer = 1 To job.GetAllDeviceIds(device_ids)
+                For deviceIndex As Integer = 1 To job.GetAllDeviceIds(projectDeviceIds)
                     ' There is no duplicate check in this branch; the list holds whatever ids the
                     ' call returns.
-                    listOfExsitingIDs.Add(device_ids(DeviceId))
+                    deviceIds.Add(projectDeviceIds(deviceIndex))
                 Next
             End If
 
             ' With no ids, the method returns False and leaves sortTable as it was passed in.
-            If listOfExsitingIDs.Count = 0 Then
+            If deviceIds.Count = 0 Then
                 MsgBox("No devices found in project!", MsgBoxStyle.Information)
                 Return False
             End If
@@ -210,8 +210,8 @@ Partial Public Class PrintSettings
             prgState.Value = 0
             ' Maximum equals the number of ids, so one PerformStep per id fills the bar, given a
             ' step of 1.
-            prgState.Maximum = listOfExsitingIDs.Count
-            For Each id As Integer In listOfExsitingIDs
+            prgState.Maximum = deviceIds.Count
+            For Each id As Integer In deviceIds
                 prgState.PerformStep()
                 device.SetId(id)
 
