@@ -112,13 +112,13 @@ Partial Public Class PrintSettings
     ''' and a count of 0 excludes matching lines.
     ''' </summary>
     Private Function GetPrintBase(ByVal sortTable As List(Of SortDeviceDesignation)) As ETPrintBase
-        Dim lstP As New Hashtable
+        Dim patternCounts As New Hashtable
         Dim myDataBase As ETDataSetBase
 
         Dim foundLine As Boolean
-        Dim myPrintBase As New ETPrintBase(CInt(_measureUnit))
+        Dim printBase As New ETPrintBase(CInt(_measureUnit))
 
-        Dim mySortableHash As Object = Nothing
+        Dim sortableRows As Object = Nothing
         Dim maxAttribCount As Integer = 0
 
         ' Sortierte DataArray erstellen
@@ -127,7 +127,7 @@ Partial Public Class PrintSettings
             ' Layout per row: columns 0 to maxAttribCount-1 hold attribute values in key order,
             ' and column maxAttribCount+1 holds the device itself so it stays with its values
             ' after sorting. Devices with fewer attributes leave trailing cells as Nothing.
-            mySortableHash = New Object(0 To sortTable.Count - 1, 0 To maxAttribCount + 1) {}
+            sortableRows = New Object(0 To sortTable.Count - 1, 0 To maxAttribCount + 1) {}
 
             Dim i As Integer = 0
             Dim j As Integer
@@ -137,27 +137,27 @@ Partial Public Class PrintSettings
                 ' Column position follows the key order of Attributes, so each device's attributes
                 ' must come in the same order for the columns to line up.
                 For Each attributeKey In item.Attributes.Keys
-                    mySortableHash(i, j) = item.GetAttribute(attributeKey)
+                    sortableRows(i, j) = item.GetAttribute(attributeKey)
                     j += 1
                 Next
-                mySortableHash(i, maxAttribCount + 1) = item
+                sortableRows(i, maxAttribCount + 1) = item
                 i += 1
             Next
 
             ' Erstellen Sortierungskriterien für Sortierfunktion
-            Dim sortCrit As Object(,) = New Object(0 To maxAttribCount - 2, 0 To 2) {}
+            Dim sortCriteria As Object(,) = New Object(0 To maxAttribCount - 2, 0 To 2) {}
             ' One ascending criterion per attribute after the first; the first attribute is never
             ' a sort key. For example, maxAttribCount 3 gives two criteria with indices 2 and 3,
             ' and maxAttribCount 1 gives none.
             For k As Integer = 1 To maxAttribCount - 1
-                sortCrit(k - 1, 0) = k + 1
-                sortCrit(k - 1, 1) = 1 ' Aufsteigend
-                sortCrit(k - 1, 2) = 0
+                sortCriteria(k - 1, 0) = k + 1
+                sortCriteria(k - 1, 1) = 1 ' Aufsteigend
+                sortCriteria(k - 1, 2) = 0
             Next
 
             ' Sorting rearranges whole rows, so reading the device back from column
             ' maxAttribCount+1 afterwards still matches its own values.
-            e3.SortArrayByIndexEx(mySortableHash, sortCrit)
+            e3.SortArrayByIndexEx(sortableRows, sortCriteria)
         End If
 
         ' ReRegEx-Grid aktualisieren
@@ -166,7 +166,7 @@ Partial Public Class PrintSettings
         ' Text-Array erzeugen
         For Each row As DataRow In gc_RegEx.DataSource.Rows
             ' Each grid text must be unique, because Hashtable.Add throws on a repeated key.
-            lstP.Add(row(COLTEXT), row(COLCOUNT))
+            patternCounts.Add(row(COLTEXT), row(COLCOUNT))
 
             ' Wenn Text ausgeschlossen ist Liste _ignoredPatterns damit Anfüllen
             If row(COLCOUNT) = 0 Then
@@ -175,12 +175,12 @@ Partial Public Class PrintSettings
         Next
 
         ' Ist der Multiplikationsfaktor 0 so wird alles ausgeschlossen!
-        If lstP.ContainsKey("*") Then
+        If patternCounts.ContainsKey("*") Then
             ' An existing "*" row keeps its count multiplied by the dialog factor. For example, a
             ' count of 2 with a factor of 3 prints 3 copies of each line matching "*".
-            lstP("*") = lstP(CStr("*")) * Convert.ToInt32(NumericUpDownMultiply.Value)
+            patternCounts("*") = patternCounts("*") * Convert.ToInt32(NumericUpDownMultiply.Value)
         Else
-            lstP.Add("*", NumericUpDownMultiply.Value)
+            patternCounts.Add("*", NumericUpDownMultiply.Value)
         End If
 
         ' A factor of 0 also puts "*" on the exclusion list.
@@ -188,9 +188,9 @@ Partial Public Class PrintSettings
             _ignoredPatterns.Add("*", 0)
         End If
 
-        If mySortableHash IsNot Nothing Then
-            For i As Integer = 0 To UBound(mySortableHash)
-                myDataBase = New ETDataSetBase(CType(mySortableHash(i, maxAttribCount + 1), SortDeviceDesignation), _measureUnit)
+        If sortableRows IsNot Nothing Then
+            For i As Integer = 0 To UBound(sortableRows)
+                myDataBase = New ETDataSetBase(CType(sortableRows(i, maxAttribCount + 1), SortDeviceDesignation), _measureUnit)
                 ' txtFontSize.Text must convert to Single, because CSng throws on non-numeric
                 ' text.
                 myDataBase.SetFont(cmbFontName.Text, _
@@ -206,7 +206,7 @@ Partial Public Class PrintSettings
                     ' A device with a single attribute prints only that value when terminal
                     ' printing is on.
                     If maxAttribCount = 1 AndAlso chkPrintTerminals.CheckState = CheckState.Checked Then
-                        objectData = CStr(mySortableHash(i, 0))
+                        objectData = CStr(sortableRows(i, 0))
                     Else
                         objectData = ""
                         ' Attributes 1 to maxAttribCount-1 each go on their own line. No break
@@ -214,8 +214,8 @@ Partial Public Class PrintSettings
                         ' blank lines.
                         For j As Integer = 1 To maxAttribCount - 1
 
-                            objectData &= mySortableHash(i, j)
-                            If j <> maxAttribCount - 1 AndAlso mySortableHash(i, j) <> "" Then
+                            objectData &= sortableRows(i, j)
+                            If j <> maxAttribCount - 1 AndAlso sortableRows(i, j) <> "" Then
                                 objectData &= System.Environment.NewLine
                             End If
                         Next
@@ -223,45 +223,45 @@ Partial Public Class PrintSettings
                         ' The first attribute goes last, on its own line, and only when other text
                         ' exists. For example, ["X1","A","B"] gives "A", "B", "X1" on three lines.
                         ' If attributes 1 and up are all empty, the label stays empty.
-                        If mySortableHash(i, 0) <> "" Then
+                        If sortableRows(i, 0) <> "" Then
                             If objectData <> "" Then
-                                If mySortableHash(i, maxAttribCount - 1) <> "" Then
+                                If sortableRows(i, maxAttribCount - 1) <> "" Then
                                     objectData &= System.Environment.NewLine
                                 End If
 
-                                objectData &= mySortableHash(i, 0)
+                                objectData &= sortableRows(i, 0)
                             End If
                             ' With klemmenOptions=3 and a non-empty attribute 1, the label shows
                             ' only the first attribute.
                             If _klemmenOptions = "klemmenOptions=3" Then
-                                If mySortableHash(i, 1) <> "" Then
-                                    objectData = mySortableHash(i, 0)
+                                If sortableRows(i, 1) <> "" Then
+                                    objectData = sortableRows(i, 0)
                                 End If
                             End If
                         End If
                     End If
                 Else
                     If maxAttribCount = 1 AndAlso chkPrintTerminals.CheckState = CheckState.Checked Then
-                        objectData = CStr(mySortableHash(i, 0))
+                        objectData = CStr(sortableRows(i, 0))
                     Else
                         objectData = ""
                         ' Single-line form joins attributes 1 and up with no separator, then ":"
                         ' and the first attribute. For example, ["X1","A","B"] gives "AB:X1". With
                         ' klemmenOptions=3 and a non-empty attribute 1, only "X1" is left.
                         For j As Integer = 1 To maxAttribCount - 1
-                            objectData &= mySortableHash(i, j)
+                            objectData &= sortableRows(i, j)
                         Next
 
-                        If mySortableHash(i, 0) <> "" Then
+                        If sortableRows(i, 0) <> "" Then
                             If _klemmenOptions = "klemmenOptions=3" Then
-                                If mySortableHash(i, 1) <> "" Then
+                                If sortableRows(i, 1) <> "" Then
                                     objectData = ""
                                 End If
                             End If
                             If objectData <> "" Then
-                                objectData &= ":" & mySortableHash(i, 0)
+                                objectData &= ":" & sortableRows(i, 0)
                             Else
-                                objectData &= mySortableHash(i, 0)
+                                objectData &= sortableRows(i, 0)
                             End If
                         End If
                     End If
@@ -286,59 +286,59 @@ Partial Public Class PrintSettings
 
                 ' Filters test attributes 1 and up, joined with no separator. The first attribute
                 ' never takes part in matching.
-                Dim testStr As String = ""
+                Dim filterText As String = ""
                 For k As Integer = 1 To maxAttribCount - 1
-                    testStr &= mySortableHash(i, k)
+                    filterText &= sortableRows(i, k)
                 Next k
 
                 ' Every pattern is checked, so a line matching several patterns is added once per
                 ' match, each time with that pattern's count.
-                For Each lstr As String In lstP.Keys
+                For Each pattern As String In patternCounts.Keys
                     If chkRegEx.Checked Then
 
                         ' Linie falls ausgeschlossen immer überspringen
-                        If IsFilteredDueToExclude(testStr) Then
+                        If IsFilteredDueToExclude(filterText) Then
                             ' An excluded line counts as handled, so it is skipped here and also
                             ' kept out of the fallback below.
                             foundLine = True
                             Continue For
                         End If
 
-                        Dim reg As New Regex(lstr.Replace("*", "/*"))
-                        ' The regex is not anchored, so a match anywhere in testStr counts.
-                        If reg.Match(testStr).Captures.Count > 0 Then
+                        Dim reg As New Regex(pattern.Replace("*", "/*"))
+                        ' The regex is not anchored, so a match anywhere in filterText counts.
+                        If reg.Match(filterText).Captures.Count > 0 Then
                             ' Überprüfe ob einzelnen Linien  ausgeschlossen sind
-                            ' lstr                                        -> Filter
-                            If lstP(lstr) = 0 Then
+                            ' pattern                                        -> Filter
+                            If patternCounts(pattern) = 0 Then
                                 ' Ausgeschlossen
                                 foundLine = True
                             Else
                                 ' Nicht ausgeschlossen. Hier wäre
                                 ' der ideale Ort, um die Daten zu 
                                 ' übermitteln.
-                                For k As Object = 1 To lstP(lstr)
-                                    myPrintBase.addDataSet(myDataBase)
+                                For k As Object = 1 To patternCounts(pattern)
+                                    printBase.addDataSet(myDataBase)
                                     foundLine = True
                                 Next
                             End If
                         End If
                     Else
                         ' In plain mode the exclusion check runs only after a pattern has matched.
-                        If MatchesFilter(lstr, testStr) Then
+                        If MatchesFilter(pattern, filterText) Then
                             ' Linie falls ausgeschlossen immer überspringen
-                            If IsFilteredDueToExclude(testStr) Then
+                            If IsFilteredDueToExclude(filterText) Then
                                 foundLine = True
                                 Continue For
                             End If
-                            If lstP(lstr) = 0 Then
+                            If patternCounts(pattern) = 0 Then
                                 ' Ausgeschlossen
                                 foundLine = True
                             Else
                                 ' Nicht ausgeschlossen. Hier wäre
                                 ' der ideale Ort, um die Daten zu 
                                 ' übermitteln.
-                                For k As Object = 1 To lstP(lstr)
-                                    myPrintBase.addDataSet(myDataBase)
+                                For k As Object = 1 To patternCounts(pattern)
+                                    printBase.addDataSet(myDataBase)
                                     foundLine = True
                                 Next
                             End If
@@ -350,7 +350,7 @@ Partial Public Class PrintSettings
                 If Not foundLine Then
                     ' Wenn Linie nicht überprüft wurde gleich
                     ' durchdrucken lassen
-                    myPrintBase.addDataSet(myDataBase)
+                    printBase.addDataSet(myDataBase)
                 End If
             Next i
         End If
@@ -366,10 +366,10 @@ Partial Public Class PrintSettings
                 ' the first checked property becomes the attribute key.
                 If lcbPrintTextList.CheckedItems.Count Then
                     Dim prop As BaseProperty = CType(lcbPrintTextList.CheckedItems(0), BaseProperty)
-                    Dim tmpSortDev As New SortDeviceDesignation()
+                    Dim labelDevice As New SortDeviceDesignation()
                     ' "#" in the grid text stands for a line break on the label.
-                    tmpSortDev.SetAttribute(prop.ToUniqueString(), row(COLTEXT).Replace("#", Environment.NewLine))
-                    myDataBase = New ETDataSetBase(tmpSortDev, _measureUnit)
+                    labelDevice.SetAttribute(prop.ToUniqueString(), row(COLTEXT).Replace("#", Environment.NewLine))
+                    myDataBase = New ETDataSetBase(labelDevice, _measureUnit)
                     myDataBase.SetFont(cmbFontName.Text, CSng(txtFontSize.Text), CInt(_measureUnit), chkBold.Checked, False)
                     myDataBase.addTextLine(row(COLTEXT).Replace("#", Environment.NewLine))
                     If rbAlignLeft.Checked Then
@@ -383,11 +383,11 @@ Partial Public Class PrintSettings
                     myDataBase.FitText = chkFitText.Checked
 
                     ' Datenbasis übergeben
-                    myPrintBase.addDataSet(myDataBase)
+                    printBase.addDataSet(myDataBase)
                 End If
             Next
         Next
-        Return myPrintBase
+        Return printBase
 
     End Function
 
@@ -424,19 +424,19 @@ Partial Public Class PrintSettings
                 keyBuilder += sortDeviceDesignation.Attributes(attributeKey)
             Next
             ' A key seen before means the device is skipped.
-            If Not Not foundLabels.Contains(keyBuilder) Then Continue For
+            If foundLabels.Contains(keyBuilder) Then Continue For
             foundLabels.Add(keyBuilder)
             sortTable.Add(sortDeviceDesignation)
         Next
     End Sub
 
     Private Sub SimpleButtonPreview_Click(sender As Object, e As EventArgs) Handles SimpleButtonPreview.Click
-        Dim myAskForPrinter As Boolean = AskForPrinter
+        Dim savedAskForPrinter As Boolean = AskForPrinter
         ' The preview runs with the printer prompt turned off. The caller's setting is restored
         ' afterwards.
         AskForPrinter = False
         DoPrintExport()
-        AskForPrinter = myAskForPrinter
+        AskForPrinter = savedAskForPrinter
     End Sub
 
     ''' <summary>
