@@ -14,10 +14,10 @@ Partial Public Class PrintSettings
     ''' </summary>
     Private Sub ComposedDevice(ByRef sortTable As List(Of SortDeviceDesignation),
                                         ByVal e3Device As IDeviceInterface,
-                                        isTerminal As Integer, ' 0:device, 1:Pin[all terminals], 2:Pin[first, middle terminal], 3:Pin[last terminal]
-                                        snamseplen As Integer,
-                                        sassseplen As Integer,
-                                        alocseplen As Integer,
+                                        designationKind As Integer, ' 0:device, 1:Pin[all terminals], 2:Pin[first, middle terminal], 3:Pin[last terminal]
+                                        deviceNameSeparatorLength As Integer,
+                                        assignmentSeparatorLength As Integer,
+                                        locationSeparatorLength As Integer,
                                         orderedPrintTexts As List(Of RENLEZA.Data.BaseProperty),
                                         ByVal e3Symbol As ISymbolInterface,
                                         ByVal e3Pin As IPinInterface,
@@ -30,36 +30,32 @@ Partial Public Class PrintSettings
                                         ByVal e3SourceDevice As IDeviceInterface,
                                         ByVal e3TargetDevice As IDeviceInterface)
         Try
-            Dim pinids As New List(Of Integer)
+            Dim rowIds As New List(Of Integer)
             ' Terminal devices yield one id per distinct pin name within each symbol. The first
             ' pin with a given name wins, while equal names on different symbols are all kept.
             If e3Device.IsTerminal = 1 Then
-                Dim arrsymbolids As Array = Nothing
-                arrsymbolids = Nothing
+                Dim symbolIds As Array = Nothing
                 ' The returned array is read from index 1 up to the count, matching the 1-based
                 ' arrays the E3 API fills.
-                Dim tmp_symbolids As Integer = e3Device.GetSymbolIds(arrsymbolids, 0)
-                For i As Integer = 1 To tmp_symbolids
+                For i As Integer = 1 To e3Device.GetSymbolIds(symbolIds, 0)
                     ' Symbols whose id cannot be set are skipped without adding pins.
-                    If e3Symbol.SetId(arrsymbolids.GetValue(i)) > 0 Then
-                        Dim dicPinIds As New Dictionary(Of String, Integer)
-                        Dim arrpinids As Array = Nothing
-                        arrpinids = Nothing
-                        Dim tmp_pinids As Integer = e3Symbol.GetPinIds(arrpinids)
-                        For j As Integer = 1 To tmp_pinids
-                            Dim tmp_tpinids As Integer = e3Pin.SetId(arrpinids.GetValue(j))
-                            If tmp_tpinids > 0 Then
+                    If e3Symbol.SetId(symbolIds.GetValue(i)) > 0 Then
+                        Dim pinIdsByName As New Dictionary(Of String, Integer)
+                        Dim pinIds As Array = Nothing
+                        For j As Integer = 1 To e3Symbol.GetPinIds(pinIds)
+                            Dim currentPinId As Integer = e3Pin.SetId(pinIds.GetValue(j))
+                            If currentPinId > 0 Then
                                 ' Only pins whose item type is 12 are collected.
-                                If e3Job.GetItemType(tmp_tpinids) = 12 Then
-                                    Dim tmp_pinsuffix As String = GetPinName(arrpinids.GetValue(j), e3Pin)
-                                    If dicPinIds.ContainsKey(tmp_pinsuffix) = False Then
-                                        dicPinIds.Add(tmp_pinsuffix, arrpinids.GetValue(j))
+                                If e3Job.GetItemType(currentPinId) = 12 Then
+                                    Dim pinName As String = GetPinName(pinIds.GetValue(j), e3Pin)
+                                    If pinIdsByName.ContainsKey(pinName) = False Then
+                                        pinIdsByName.Add(pinName, pinIds.GetValue(j))
                                     End If
                                 End If
                             End If
                         Next
-                        For Each iPinid As Integer In dicPinIds.Values
-                            pinids.Add(iPinid)
+                        For Each uniquePinId As Integer In pinIdsByName.Values
+                            rowIds.Add(uniquePinId)
                         Next
                     End If
                 Next
@@ -67,14 +63,12 @@ Partial Public Class PrintSettings
                 ' For PLC export, only pins carrying the configured physical address attribute
                 ' become rows. A device with none yields no rows.
                 If projectCompleteExportType = CsvExportProjectComplete.ExportType.Plc Then
-                    Dim arrpinids As Array = Nothing
-                    arrpinids = Nothing
-                    Dim tmp_pinids As Integer = e3Device.GetPinIds(arrpinids)
-                    For j As Integer = 1 To tmp_pinids
-                        Dim tmp_tpinids As Integer = e3Pin.SetId(arrpinids.GetValue(j))
-                        If tmp_tpinids > 0 Then
+                    Dim pinIds As Array = Nothing
+                    For j As Integer = 1 To e3Device.GetPinIds(pinIds)
+                        Dim currentPinId As Integer = e3Pin.SetId(pinIds.GetValue(j))
+                        If currentPinId > 0 Then
                             If e3Pin.HasAttribute(_configuration.ProjectCompleteAttributes.PlcPhysicalAddressAttributeName) = 1 Then
-                                pinids.Add(tmp_tpinids)
+                                rowIds.Add(currentPinId)
                             End If
                         End If
                     Next
@@ -82,29 +76,27 @@ Partial Public Class PrintSettings
                     ' For project export, a cable or wire group gives one row per contained wire.
                     ' Otherwise a cable gives a single row and a wire group gives none.
                     If outputForProjectComplete Then
-                        Dim arrpinids As Array = Nothing
-                        arrpinids = Nothing
-                        Dim tmp_pinids As Integer = e3Device.GetPinIds(arrpinids)
-                        For j As Integer = 1 To tmp_pinids
-                            pinids.Add(arrpinids.GetValue(j))
+                        Dim pinIds As Array = Nothing
+                        For j As Integer = 1 To e3Device.GetPinIds(pinIds)
+                            rowIds.Add(pinIds.GetValue(j))
                         Next
                     Else
                         ' Without project export, a cable prints as one row and a wire group adds
                         ' nothing.
                         If Not e3Device.IsWireGroup = 1 Then
-                            pinids.Add(e3Device.GetId)
+                            rowIds.Add(e3Device.GetId)
                         Else
                             ' Do Not Add the id of the wire group
                         End If
                     End If
                 Else
-                    pinids.Add(e3Device.GetId)
+                    rowIds.Add(e3Device.GetId)
                 End If
             End If
             ' The same id, whether a pin id or a device id, is handed to both the device and the
             ' component object. Every read below in this iteration depends on these positions, and
             ' the caller's objects stay moved after the method returns.
-            For Each pinId As Integer In pinids
+            For Each pinId As Integer In rowIds
                 e3Device.SetId(pinId)
                 e3Component.SetId(pinId)
                 Dim attText As String = ""
@@ -115,23 +107,23 @@ Partial Public Class PrintSettings
                         If sp IsNot Nothing Then
                             Select Case sp.Property
                                 Case RENLEZA.Data.ObjectProperty.Properties.DeviceName
-                                    If isTerminal = 0 Then
+                                    If designationKind = PinDesignation.NumberOnly Then
                                         attText = e3Device.GetName
                                         sort.DevTerm = ""
                                     Else
                                         attText = e3Device.GetName
                                         sort.DevTerm = GetPinName(pinId, e3Pin)
                                     End If
-                                    ' Shortening drops the first snamseplen characters, for
+                                    ' Shortening drops the first deviceNameSeparatorLength characters, for
                                     ' example "-K1" with a length of 1 becomes "K1". A length
                                     ' greater than the text makes Substring throw, ending the
                                     ' method through the Catch below.
                                     If chkShortenPrefixes.Checked And attText.Length > 1 Then
-                                        attText = attText.Substring(snamseplen)
+                                        attText = attText.Substring(deviceNameSeparatorLength)
                                     End If
                                     sort.SetAttribute(bp.ToUniqueString, attText)
                                 Case RENLEZA.Data.ObjectProperty.Properties.DeviceAssignment
-                                    If isTerminal = 0 Then
+                                    If designationKind = PinDesignation.NumberOnly Then
                                         sort.DevTerm = ""
                                     Else
                                         sort.DevTerm = GetPinName(pinId, e3Pin)
@@ -143,11 +135,11 @@ Partial Public Class PrintSettings
                                         attText = ""
                                     End If
                                     If chkShortenPrefixes.Checked And attText.Length > 1 Then
-                                        attText = attText.Substring(sassseplen)
+                                        attText = attText.Substring(assignmentSeparatorLength)
                                     End If
                                     sort.SetAttribute(bp.ToUniqueString, attText)
                                 Case RENLEZA.Data.ObjectProperty.Properties.DeviceLocation
-                                    If isTerminal = 0 Then
+                                    If designationKind = PinDesignation.NumberOnly Then
                                         sort.DevTerm = ""
                                     Else
                                         sort.DevTerm = GetPinName(pinId, e3Pin)
@@ -157,7 +149,7 @@ Partial Public Class PrintSettings
                                         attText = ""
                                     End If
                                     If chkShortenPrefixes.Checked And attText.Length > 1 Then
-                                        attText = attText.Substring(alocseplen)
+                                        attText = attText.Substring(locationSeparatorLength)
                                     End If
                                     sort.SetAttribute(bp.ToUniqueString, attText)
                                 Case RENLEZA.Data.ObjectProperty.Properties.ComponentName
@@ -414,12 +406,12 @@ Partial Public Class PrintSettings
                     Next
                 Else
                     If e3Device.IsTerminal = 1 Then
-                        Select Case isTerminal
-                            Case 0
+                        Select Case designationKind
+                            Case PinDesignation.NumberOnly
                                 sort.SetAttribute("DevTerm", e3Device.GetName)
-                            Case 1
+                            Case PinDesignation.Incremental
                                 sort.SetAttribute("DevTerm", $"{e3Device.GetName}:{GetPinName(pinId, e3Pin)}")
-                            Case 2
+                            Case PinDesignation.FormattedNumber
                                 sort.SetAttribute("DevTerm", GetPinName(pinId, e3Pin))
                         End Select
                     End If
@@ -427,14 +419,14 @@ Partial Public Class PrintSettings
 
                 ' A row is kept only if at least one attribute is non-empty. The DevTerm entry
                 ' counts too, so a pin name alone is enough to keep a row.
-                Dim attributNot As Boolean = False
-                For Each att As String In sort.Attributes.Keys
-                    If sort.Attributes(att) <> "" Then
-                        attributNot = True
+                Dim hasText As Boolean = False
+                For Each key As String In sort.Attributes.Keys
+                    If sort.Attributes(key) <> "" Then
+                        hasText = True
                     End If
                 Next
 
-                If attributNot = True Then
+                If hasText = True Then
                     ' Filtering reads the attribute on the device object as positioned on the
                     ' current id. Only the exact text "1" passes. Devices without the attribute
                     ' pass only when the default filter value is 1, and an empty filter name keeps
@@ -470,11 +462,11 @@ Partial Public Class PrintSettings
         Dim insertionPosX As Object = Nothing
         Dim insertionPosY As Object = Nothing
         Dim insertionPosZ As Object = Nothing
-        Dim objAngle As Object = Nothing
-        If e3Device.GetPanelLocation(insertionPosX, insertionPosY, insertionPosZ, objAngle) <> 1 Then Return Nothing
+        Dim angle As Object = Nothing
+        If e3Device.GetPanelLocation(insertionPosX, insertionPosY, insertionPosZ, angle) <> 1 Then Return Nothing
         ' CInt rounds a fractional angle to the nearest integer, with halves going to the even
         ' neighbour.
-        resultAngle = CInt(objAngle)
+        resultAngle = CInt(angle)
         If carrierRotation.HasValue Then
             ' The result lands in 0..359 only while the difference stays above −360. For example
             ' 90 against 270 gives 180, and −90 against 0 gives 270.
