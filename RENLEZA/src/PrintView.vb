@@ -78,7 +78,7 @@ Public Class PrintViewDoc
     Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
         MyBase.OnPrintPage(e)
         Dim g As Graphics = e.Graphics
-        Dim bpenred As New Pen(Color.Blue, 0.01)
+        Dim bluePen As New Pen(Color.Blue, 0.01)
 
         Dim whitePen As Pen = New Pen(Color.MistyRose, 0.01)
         If bGetPhVals = False Then
@@ -123,27 +123,27 @@ Public Class PrintViewDoc
                 ' This equals (startLine - 1) * colcnt + startColumn - 1 empty cells. Example:
                 ' start 2/3 with 4 columns gives 2*4 - 1 - 1 = 6, so the first real label lands in
                 ' row 2, column 3.
-                Dim n1 As Integer = pstartline * colcnt - (colcnt - pstartcolumn) - 1
-                Dim slist As List(Of ETDataSetBase) = New List(Of ETDataSetBase)
-                Dim w As Queue
-                w = New Queue
-                For ii = 1 To n1
+                Dim emptyCellCount As Integer = pstartline * colcnt - (colcnt - pstartcolumn) - 1
+                Dim paddedList As List(Of ETDataSetBase) = New List(Of ETDataSetBase)
+                Dim fillers As Queue
+                fillers = New Queue
+                For ii = 1 To emptyCellCount
                     ' Each filler holds one empty line, so the per-line height below never divides
                     ' by a zero count.
                     Dim eds As ETDataSetBase = New ETDataSetBase(Nothing, intMeasure)
                     eds.SetFont(FontFamily.GenericSansSerif.Name, 12, intMeasure, False, False)
                     eds.addTextLine("")
-                    w.Enqueue(eds)
-                    slist.Add(eds)
+                    fillers.Enqueue(eds)
+                    paddedList.Add(eds)
                 Next
                 For Each eds As Object In datasetlist
-                    slist.Add(eds)
+                    paddedList.Add(eds)
                 Next
                 ' Clear empties the list object the caller passed in. The field then points at the
                 ' padded list.
                 datasetlist.Clear()
                 datasetlist = New List(Of ETDataSetBase)
-                datasetlist = slist
+                datasetlist = paddedList
             End If
 
             ' The padding has already been applied by this point. Cancelling resets bGetPhVals so
@@ -167,15 +167,15 @@ Public Class PrintViewDoc
                 MessageBox.Show(tm.GetString("Die eingetragene Höhe und Breite der Etiketten ist größer als die Seitenvorschau.") & vbNewLine & tm.GetString("Bitte korrigieren Sie die Höhe und Breite des Etikettendrucks."), "E3.ETPrint", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
-            Dim n As Single
+            Dim pageFraction As Single
             ' Rounds up to whole pages. Example: 25 labels on a 3 x 4 grid gives 2.08, so 3 pages.
             ' An empty list gives 0 pages, and nothing is drawn.
-            n = datasetlist.Count / (rowcnt * colcnt)
+            pageFraction = datasetlist.Count / (rowcnt * colcnt)
             Try
-                If Decimal.Truncate(n) < n Then
-                    neededsides = Decimal.Truncate(n) + 1
+                If Decimal.Truncate(pageFraction) < pageFraction Then
+                    neededsides = Decimal.Truncate(pageFraction) + 1
                 Else
-                    neededsides = Decimal.Truncate(n)
+                    neededsides = Decimal.Truncate(pageFraction)
                 End If
             Catch ex As Exception
                 e.Cancel = True
@@ -201,8 +201,8 @@ Public Class PrintViewDoc
 
         sidecnt += 1
 
-        Dim bpenblack As New Pen(Color.Black, 0.01)
-        Dim bpenred2 As New Pen(Color.Red, 0.01)
+        Dim blackPen As New Pen(Color.Black, 0.01)
+        Dim redPen As New Pen(Color.Red, 0.01)
 
 
         If sidecnt <= neededsides Then
@@ -331,10 +331,10 @@ Public Class PrintViewDoc
         If btransform = False And e.HasMorePages = False Then
             printed = True
         End If
-        bpenred.Dispose()
+        bluePen.Dispose()
         whitePen.Dispose()
-        bpenblack.Dispose()
-        bpenred2.Dispose()
+        blackPen.Dispose()
+        redPen.Dispose()
 
     End Sub
 
