@@ -27,7 +27,7 @@ Public Class ETDataSetBase
     Protected vfullTextWidth As Single
     Protected vshrinktofit As Boolean
 
-    Sub New(device As SortDeviceDesignation, intMeasure As PrintSettings.GraphicsUnit)
+    Sub New(device As SortDeviceDesignation, measureUnit As PrintSettings.GraphicsUnit)
         vtexts = New List(Of String)
         ' dg is shared and created only once. Setting PageUnit here also changes the unit for
         ' every later measurement by other instances. Units other than mm and inch leave the
@@ -35,7 +35,7 @@ Public Class ETDataSetBase
         If dg Is Nothing Then
             dg = dummyfrm.CreateGraphics()
         End If
-        Select Case intMeasure
+        Select Case measureUnit
             Case PrintSettings.GraphicsUnit.mm
                 dg.PageUnit = GraphicsUnit.Millimeter
             Case PrintSettings.GraphicsUnit.inch
@@ -51,7 +51,7 @@ Public Class ETDataSetBase
     ''' <summary>
     ''' The size is always taken in points, whatever the page unit of dg is.
     ''' </summary>
-    Public Sub SetFont(fontname As String, size As Single, intMeasure As Integer, Optional bold As Boolean = False, Optional italic As Boolean = False)
+    Public Sub SetFont(fontname As String, size As Single, measureUnit As Integer, Optional bold As Boolean = False, Optional italic As Boolean = False)
         ' The previous font is disposed, so a Font reference obtained earlier refers to a disposed
         ' object.
         If vfont IsNot Nothing Then
@@ -74,21 +74,21 @@ Public Class ETDataSetBase
         End If
     End Sub
 
-    Public Sub addTextLine(vstr As String)
+    Public Sub addTextLine(text As String)
         If vfont Is Nothing Then Throw New Exception("Before adding Text a font must be set with eg. SetFont( ""Arial"", 12 )")
 
         Dim s As SizeF
         ' MeasureString gives no height for an empty string. Blank lines are measured as "a" so
         ' that they still take one line height.
-        If vstr = "" Or vstr = " " Then
+        If text = "" Or text = " " Then
             s = MeasureInPageUnit(dg, "a", vfont)
         Else
-            s = MeasureInPageUnit(dg, vstr, vfont)
+            s = MeasureInPageUnit(dg, text, vfont)
         End If
         If vfullTextWidth < s.Width Then vfullTextWidth = s.Width
 
         vfullTextHeigth += s.Height
-        vtexts.Add(vstr)
+        vtexts.Add(text)
     End Sub
 
     ''' <summary>

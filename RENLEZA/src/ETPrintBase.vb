@@ -7,21 +7,21 @@ Public Class ETPrintBase
 
 #Region "Members"
     Private datalist As New List(Of ETDataSetBase)
-    Private bprinter As Boolean = False
+    Private _askForPrinter As Boolean = False
 #End Region
 
     ''' <summary>
     ''' 4 and 6 are the GraphicsUnit values for Inch and Millimeter. Other values keep the shared
     ''' unit as it is.
     ''' </summary>
-    Public Sub New(intMeasure As Integer)
+    Public Sub New(measureUnit As Integer)
         If dg Is Nothing Then
             dg = dummyfrm.CreateGraphics()
         End If
-        Select Case intMeasure
-            Case 4
+        Select Case measureUnit
+            Case PrintSettings.GraphicsUnit.inch
                 dg.PageUnit = GraphicsUnit.Inch
-            Case 6
+            Case PrintSettings.GraphicsUnit.mm
                 dg.PageUnit = GraphicsUnit.Millimeter
         End Select
     End Sub
@@ -61,10 +61,10 @@ Public Class ETPrintBase
     ''' <returns></returns>
     Public Property AskForPrinter As Boolean
         Get
-            Return bprinter
+            Return _askForPrinter
         End Get
         Set(value As Boolean)
-            bprinter = value
+            _askForPrinter = value
         End Set
     End Property
 
@@ -138,7 +138,7 @@ Public Class ETPrintBase
 
             ' The printer dialog appears only when AskForPrinter is set. Cancel or Abort ends
             ' printing before any preview is shown.
-            If bprinter Then
+            If _askForPrinter Then
                 pDiag.Document = printDoc
                 ' Uses the newer Windows print dialog style.
                 pDiag.UseEXDialog = True
