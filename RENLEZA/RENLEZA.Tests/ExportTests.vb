@@ -145,9 +145,9 @@ Public Class ExportRuleTests
     <Fact>
     Public Sub FileExport_RunsWithoutAScriptAndKeepsEachLabelOnOneLine()
         Dim printBase = Labels(New SortDeviceDesignation())
-        printBase.ers(0).SetFont("DejaVu Sans", 10, PrintSettings.GraphicsUnit.mm)
-        printBase.ers(0).addTextLine("-K1")
-        printBase.ers(0).addTextLine($"Motor{Environment.NewLine}contactor")
+        printBase.DataSets(0).SetFont("DejaVu Sans", 10, PrintSettings.GraphicsUnit.mm)
+        printBase.DataSets(0).addTextLine("-K1")
+        printBase.DataSets(0).addTextLine($"Motor{Environment.NewLine}contactor")
         Dim file = Path.Combine(_folder, "labels.txt")
         Call New FileExport(New ScriptControl() With {.ScriptFullName = Path.Combine(_folder, "none.vb")}, "ToFile", file).Export(printBase)
         Assert.Equal({"-K1Motor contactor"}, IO.File.ReadAllLines(file))

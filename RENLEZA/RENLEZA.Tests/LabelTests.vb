@@ -34,7 +34,7 @@ Public Class LabelTests
         Dim sortTable As New List(Of SortDeviceDesignation)
         Assert.True(Invoke(_form, "GetSortDeviceDesignations", sortTable, False))
         Dim printBase = CType(Invoke(_form, "GetPrintBase", sortTable), ETPrintBase)
-        Return printBase.ers.Select(Function(label) String.Join("|", label.Texts)).ToArray()
+        Return printBase.DataSets.Select(Function(label) String.Join("|", label.Texts)).ToArray()
     End Function
 
     <Fact>

@@ -40,7 +40,7 @@ Public Class ETPrintBase
     ''' Gibt die Liste der Datenobjekte zurück
     ''' </summary>
     ''' <returns></returns>
-    Public ReadOnly Property ers As List(Of ETDataSetBase)
+    Public ReadOnly Property DataSets As List(Of ETDataSetBase)
         Get
             Return datalist
         End Get

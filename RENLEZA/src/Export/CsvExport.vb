@@ -24,7 +24,7 @@ Namespace Export
         Public Sub Export(etPrintBase As ETPrintBase)
             _trigger.Run("Script", "Before_" & _triggerFunctionName, Nothing)
             Using sw = New StreamWriter(_fileName)
-                For Each ed As ETDataSetBase In etPrintBase.ers
+                For Each ed As ETDataSetBase In etPrintBase.DataSets
                     ' Writes one line per dataset, with its texts joined with no separator. Line
                     ' breaks inside the texts become spaces, so each dataset stays on a single output
                     ' line.
@@ -63,7 +63,7 @@ Namespace Export
                 Dim csv = New CsvWriter(writer)
                 csv.Configuration.Delimiter = Delimiter
                 PrintHeader(csv)
-                For Each ed As ETDataSetBase In etPrintBase.ers
+                For Each ed As ETDataSetBase In etPrintBase.DataSets
                     ' Each property must write exactly one field, even an empty one, so the
                     ' columns stay in line with the header.
                     For Each [property] In Properties

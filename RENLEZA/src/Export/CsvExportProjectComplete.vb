@@ -60,7 +60,7 @@ Public Class CsvExportProjectComplete
             ' new line.
             PrintHeader(csv, allProjectCompleteVisibleProperties)
 
-            For Each devicePage In etPrintBase.ers
+            For Each devicePage In etPrintBase.DataSets
                 ' Enum.Parse throws when the attribute is empty or is neither a member name nor a
                 ' number, so one entry with a missing or misspelled kind stops the whole export.
                 ' Name matching is case-sensitive. Entries of any other kind are skipped.
